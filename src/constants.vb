@@ -66,9 +66,11 @@ End Enum
 ''' </summary>
 Public Enum enumContactTypes2
     ' tblContactType --------------------
+    All2 = 0
     Mentor2 = 1
     Mentee2 = 2
     Parent2 = 3
+    Client2 = 4
     Teacher2 = 5
     Person2 = 99
     School2 = 104
@@ -210,6 +212,24 @@ Public Enum enumDiaryCategories13
     Contacts13
     Rels13
     Note13
+End Enum
+
+Public Enum enumDiaryRecType
+    ' tblDiaryRecordType ---------------
+    InitialContact1 = 1
+End Enum
+
+' log categories and types written to cmlog.txt; 0 means none given
+Public Enum enumGSCMerrorCategory
+    DBupdateError = 1
+End Enum
+
+Public Enum enumCategory
+    SystemClasses = 1
+End Enum
+
+Public Enum LogType
+    err = 1
 End Enum
 
 Public Enum enumDiaryStandardEntriesCols14

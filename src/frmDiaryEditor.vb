@@ -198,7 +198,7 @@ Partial Public Class frmDiaryEditor
         Try
             Me.SuspendLayout()
             Dim swDate As Date = #1/1/1990# : Dim ewDate As Date = #1/1/2090#
-            Dim ds As DataSet : ds = gDiary.DSget(True, swDate, ewDate, 0, 0, 0, 0, 0, enumDiaryDSOptions.emptyset)
+            Dim ds As DataSet : ds = gDiary.DSget(True, swDate, ewDate, 0, 0, 0, 0, 0, enumDiaryDSOptions11.emptyset11)
             ' One DataSet serves all three lists. Each combo reaches its own table through
             ' "table.column" members.
             cmbEntryType.DataSource = ds : cmbEntryType.DisplayMember = "tblDiaryRecordType.Literal" : cmbEntryType.ValueMember = "tblDiaryRecordType.ID"
