@@ -244,6 +244,10 @@ Partial Public Class cm
         End If
     End Sub
 
+    Private Sub mnuExit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuExit.Click
+        Me.Close()
+    End Sub
+
     Private Sub mnuHelpZALTEFEN_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuHelpZALTEFEN.Click
 
         Dim ie As Object

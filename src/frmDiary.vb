@@ -429,6 +429,9 @@ Public Class frmDiary
                         If dv.IsNew = True Then
 
                         End If
+                    ElseIf dr = DialogResult.Abort Then
+                        ' The editor's Delete: Save removes the row through DIARY_DELETE.
+                        dv.Delete()
                     Else
                         If dv.IsNew = True Then
                             'nothing
