@@ -1,6 +1,11 @@
 Imports System.ComponentModel
 Public Class frmDiary
 
+    Public Sub New()
+        MyBase.New()
+        InitializeComponent()
+    End Sub
+
     Dim mDiary As Diary
 
     Private WithEvents mDS As DataSet
@@ -694,7 +699,8 @@ Public Class frmDiary
                     oRow = oDSsubjects.Tables(sTableName).NewRow
                     oRow(0) = 0
                     oRow(1) = "ANY"
-                    oDSsubjects.Tables(sTableName).Rows.InsertAt(oRow, 0)
+                    ' tblContactTypes has its own ID 0 row (All Contacts), which stands for ANY too.
+                    If oDSsubjects.Tables(sTableName).Select("ID = 0").Length = 0 Then oDSsubjects.Tables(sTableName).Rows.InsertAt(oRow, 0)
                     Me.cmbFtype.DataSource = oDSsubjects.Tables(sTableName)
                     cmbFtype.Tag = sTableName
                 End If

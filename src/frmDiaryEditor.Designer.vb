@@ -256,7 +256,6 @@ Partial Public Class frmDiaryEditor
         Me.cmdDelete.Size = New System.Drawing.Size(50, 20)
         Me.cmdDelete.TabIndex = 7
         Me.cmdDelete.Text = "Delete"
-        Me.cmdDelete.Visible = False
         '
         'Label1
         '

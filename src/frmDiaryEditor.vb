@@ -199,11 +199,11 @@ Partial Public Class frmDiaryEditor
             Me.SuspendLayout()
             Dim swDate As Date = #1/1/1990# : Dim ewDate As Date = #1/1/2090#
             Dim ds As DataSet : ds = gDiary.DSget(True, swDate, ewDate, 0, 0, 0, 0, 0, enumDiaryDSOptions11.emptyset11)
-            ' One DataSet serves all three lists. Each combo reaches its own table through
-            ' "table.column" members.
-            cmbEntryType.DataSource = ds : cmbEntryType.DisplayMember = "tblDiaryRecordType.Literal" : cmbEntryType.ValueMember = "tblDiaryRecordType.ID"
-            cmbEntryStatus.DataSource = ds : cmbEntryStatus.DisplayMember = "tblDiaryRecordStatus.Literal" : cmbEntryStatus.ValueMember = "tblDiaryRecordStatus.ID"
-            cmbSubjectCategory.DataSource = ds : cmbSubjectCategory.DisplayMember = "tblDiaryRecordCategory.Literal" : cmbSubjectCategory.ValueMember = "tblDiaryRecordCategory.ID"
+            ' One DataSet serves all three lists. Each combo is bound to its own table (Mono's
+            ' lists do not follow "table.column" members).
+            cmbEntryType.DataSource = ds.Tables("tblDiaryRecordType") : cmbEntryType.DisplayMember = "Literal" : cmbEntryType.ValueMember = "ID"
+            cmbEntryStatus.DataSource = ds.Tables("tblDiaryRecordStatus") : cmbEntryStatus.DisplayMember = "Literal" : cmbEntryStatus.ValueMember = "ID"
+            cmbSubjectCategory.DataSource = ds.Tables("tblDiaryRecordCategory") : cmbSubjectCategory.DisplayMember = "Literal" : cmbSubjectCategory.ValueMember = "ID"
             Me.ResumeLayout()
             change8 = True
             Return True
@@ -221,21 +221,21 @@ Partial Public Class frmDiaryEditor
             If CategoryID = 1 Or CategoryID = 2 Then
                 If CategoryID = 1 Then
                     Str = "tblContactTypes.Literal" : Str2 = "tblContactTypes.ID"
-                    ' DisplayMember still names the previous category's table here, so the list
+                    ' Tag still names the previous category's table here, so the list
                     ' reloads only when the category changes.
-                    If cmbSubjectType.DataSource Is Nothing Or cmbSubjectType.DisplayMember <> Str Then
+                    If cmbSubjectType.DataSource Is Nothing Or cmbSubjectType.Tag <> Str Then
                         ds = gContact.DatasetGet(True, #1/1/1990#, #1/1/2090#, -1, 0, 0)
-                        cmbSubjectType.DataSource = ds
+                        cmbSubjectType.DataSource = ds.Tables("tblContactTypes")
                     End If
                 ElseIf CategoryID = 2 Then
                     Str = "tblRelTypes.Literal" : Str2 = "tblRelTypes.ID"
-                    If cmbSubjectType.DataSource Is Nothing Or cmbSubjectType.DisplayMember <> Str Then
+                    If cmbSubjectType.DataSource Is Nothing Or cmbSubjectType.Tag <> Str Then
                         ds = gRel.DatasetGet(True, #1/1/1990#, #1/1/2090#, -1, 0, 0)
-                        cmbSubjectType.DataSource = ds
+                        cmbSubjectType.DataSource = ds.Tables("tblRelTypes")
                     End If
                 End If
                 cmbSubjectType.Visible = True
-                cmbSubjectType.DisplayMember = Str : cmbSubjectType.ValueMember = Str2 : cmbSubjectType.SelectedValue = SubjectTypeid
+                cmbSubjectType.Tag = Str : cmbSubjectType.DisplayMember = "Literal" : cmbSubjectType.ValueMember = "ID" : cmbSubjectType.SelectedValue = SubjectTypeid
                 If cmbSubjectType.SelectedValue Is Nothing Then cmbSubjectName.SelectedIndex = -1
                 cmbSubjectName.SelectedIndex = -1
                 cmbSubjectName.Visible = False : lblSubjectName.Text = "" : lblSubjectNote.Visible = False : lblSubjectMsg.Visible = True
@@ -261,23 +261,23 @@ Partial Public Class frmDiaryEditor
             ElseIf CategoryID = 1 Or CategoryID = 2 Then
                 If CategoryID = 1 Then
                     Str = "ContactsList.Name" : Str3 = "ContactsList.ID" : Str2 = SubjectTypeID.ToString
-                    ' Tag holds the subject type ID the list was loaded for. A different type
-                    ' forces a reload filtered by the new type.
-                    If cmbSubjectName.DataSource Is Nothing Or cmbSubjectName.DisplayMember <> Str Or cmbSubjectName.Tag <> Str2 Then
+                    ' Tag holds the list and subject type ID the list was loaded for. A different
+                    ' type forces a reload filtered by the new type.
+                    If cmbSubjectName.DataSource Is Nothing Or cmbSubjectName.Tag <> Str & Str2 Then
                         ds = gContact.DatasetListGet(False, #1/1/1990#, #1/1/2090#, SubjectTypeID, 0)
-                        cmbSubjectName.DataSource = ds
+                        cmbSubjectName.DataSource = ds.Tables("ContactsList")
                     End If
                 ElseIf CategoryID = 2 Then
                     Str = "RelsList.Name" : Str3 = "RelsList.ID" : Str2 = SubjectTypeID.ToString
-                    If cmbSubjectName.DataSource Is Nothing Or cmbSubjectName.DisplayMember <> Str Or cmbSubjectName.Tag <> Str2 Then
+                    If cmbSubjectName.DataSource Is Nothing Or cmbSubjectName.Tag <> Str & Str2 Then
                         ds = gRel.DatasetListGet(False, #1/1/1990#, #1/1/2090#, SubjectTypeID, 0)
-                        cmbSubjectName.DataSource = ds
+                        cmbSubjectName.DataSource = ds.Tables("RelsList")
                     End If
                 End If
                 cmbSubjectName.Visible = True
-                cmbSubjectName.DisplayMember = Str : cmbSubjectName.ValueMember = Str3 : cmbSubjectName.SelectedValue = SubjectID
+                cmbSubjectName.DisplayMember = "Name" : cmbSubjectName.ValueMember = "ID" : cmbSubjectName.SelectedValue = SubjectID
                 If cmbSubjectName.SelectedValue Is Nothing Then cmbSubjectName.SelectedIndex = -1
-                cmbSubjectName.Tag = Str2 : lblSubjectName.Text = ""
+                cmbSubjectName.Tag = Str & Str2 : lblSubjectName.Text = ""
                 If Not cmbSubjectName.SelectedItem Is Nothing Then lblSubjectName.Text = cmbSubjectName.SelectedItem(1)
                 lblSubjectNote.Visible = False : lblSubjectMsg.Visible = False
             Else
