@@ -376,6 +376,9 @@ Public Class Diary
                     row.RowState = DataRowState.Modified Or _
                     row.RowState = DataRowState.Deleted Then
                     current = row.RowState.ToString + Environment.NewLine
+                    ' A deleted row has no current values to read. DS is the caller's copy (its
+                    ' lookup rows may be missing), so the original values are brought back.
+                    If row.RowState = DataRowState.Deleted Then DS.EnforceConstraints = False : row.RejectChanges()
                     ' under this case, all columns are included even if not changed
                     ' originally, does NOT add an entry in contact record
                     For f = 0 To table.Columns.Count - 1

@@ -282,8 +282,7 @@ WHERE c.ID = ?3
 ');
 
 -- Parameters in the order of Contact.createAdapters (no ID). Yes/No values: the mentor checks
--- are stored as -1 for yes (ContactsValidate tests "Not (a And b And c)", which holds only for
--- -1), Privacy as 1 (ContactShow tests "Privacy > 0").
+-- are stored as -1 for yes (Jet's True), Privacy as 1 (ContactShow tests "Privacy > 0").
 INSERT INTO MSysQueries (Name, SQL) VALUES ('qryContactInsert', '
 INSERT INTO tblContacts (Type, FirstName, OtherNames, LastName,
        Street1, Street2, Town, State, Postcode,
@@ -459,7 +458,9 @@ ORDER BY r.Type, o.FullName COLLATE NOCASE, r.ID
 -- columns of enumDiaryCols10, named as frmDiary's grid and Diary's insert/update SourceColumns
 -- read them. Entries dated within pStart .. pEnd (whole days); subject, subject type, status,
 -- type and category filter when not 0. pOptions (enumDiaryDSOptions11): 0 no row, 1 diary
--- entries (not log), 2 log entries, 3 both, 4 diary entries including, for a contact subject,
+-- entries: all but the logs of diary entries (LogDiaryID set), so the logged changes of contacts
+-- and relationships (status "No Action") show in the diary window with the entries, 2 log
+-- entries (isLog set), 3 all, 4 diary entries including, for a contact subject,
 -- the entries of its relationships, and for a relationship subject (category 2), the entries of
 -- its two contacts. SubjectName / SubjectType are the contact's or the relationship's, by
 -- category. ParentID / ChildID are the relationship's contacts (category 2).
@@ -501,7 +502,7 @@ LEFT JOIN tblRelationships AS r ON d.CategoryID = 2 AND r.ID = d.SubjectID
 LEFT JOIN tblRelationshipTypes AS srt ON d.CategoryID = 2 AND srt.ID = d.SubjectTypeID
 LEFT JOIN tblContacts AS rp ON rp.ID = r.IDparent
 LEFT JOIN tblContacts AS rc ON rc.ID = r.IDchild
-WHERE ((?8 IN (1, 4) AND IFNULL(d.isLog, 0) = 0)
+WHERE ((?8 IN (1, 4) AND IFNULL(d.LogDiaryID, 0) = 0)
        OR (?8 = 2 AND IFNULL(d.isLog, 0) <> 0)
        OR ?8 = 3)
   AND d.[Date] >= date(?1)
