@@ -231,6 +231,9 @@ Partial Public Class ContactForm
                 mDS.Tables("Contacts").Clear()
                 ds = gContact.DatasetGet(False, #1/1/1990#, #1/1/2090#, ID, mType, 0)
                 mDS.Merge(ds)
+                ' Mono's grid loses its current row for good when its list is cleared, and misses rows
+                ' merged into an empty list, so it is unbound here and bound afresh below.
+                grdRels.SetDataBinding(Nothing, "")
                 mDSlistRelsExt.Tables("RelsListExt").Clear()
             End If
 
@@ -254,6 +257,7 @@ Partial Public Class ContactForm
                     Me.Text = "No current " & mTypeName
                 End If
             End If
+            grdRels.SetDataBinding(mDSlistRelsExt, "RelsListExt")
             mID = ID
             Return True
 
@@ -472,7 +476,7 @@ Partial Public Class ContactForm
                     ElseIf r(1) = enumContactTypes2.Mentor2 Then
                         If r(28) = enumStatus4.Current4 Then
                             ' A mentor set to Current needs columns 37, 38 and 39 all set.
-                            If Not (r(37) And r(38) And r(39)) Then
+                            If Not (CBool(r(37)) And CBool(r(38)) And CBool(r(39))) Then
                                 msg += "The referee checks etc have not been done. " & vbCrLf
                             End If
                         End If
@@ -568,8 +572,9 @@ Partial Public Class ContactForm
 
     Private Sub Parser(ByVal sender As Object, ByVal cevent As ConvertEventArgs)
         Try
-            If cevent.GetType() Is GetType(DBNull) Then Exit Sub
-            ' Only warns the user. The value and the conversion are left unchanged.
+            ' An empty box stays Null (Mono's binding would turn "" into the date 1/1/0001).
+            If IsDBNull(cevent.Value) OrElse CStr(cevent.Value) = "" Then cevent.Value = DBNull.Value : Exit Sub
+            ' Otherwise only warns the user. The value and the conversion are left unchanged.
             If cevent.DesiredType Is GetType(Integer) Then
                 If Not IsNumeric(cevent.Value) Then
                     MsgBox("Should be a number")

@@ -46,9 +46,13 @@ Partial Public Class ContactForm
 		Try
 			' Old rows are cleared before the merge so relationships removed since the last load
 			' don't remain in the grid.
+			' Mono's grid loses its current row for good when its list is cleared, and misses rows
+			' merged into an empty list, so it is unbound for the reload and bound afresh.
+			grdRels.SetDataBinding(Nothing, "")
 			mDSlistRelsExt.Tables("RelsListExt").Clear()
 			dsTemp = gRel.DatasetListExtGet(False, New Date(1990, 1, 1), New Date(2090, 1, 1), mID, 0, 0)
 			mDSlistRelsExt.Merge(dsTemp)
+			grdRels.SetDataBinding(mDSlistRelsExt, "RelsListExt")
 		Catch ex As Exception
 			msg("Error refreshing relationships:", "relsRefresh", ex)
 		End Try
@@ -61,9 +65,9 @@ Partial Public Class ContactForm
 			R = grdRels.CurrentRowIndex
 			If R < 0 Then Exit Sub
 
-			' The grid row index is used as a row index of RelsListExt, which holds only while the
-			' grid shows that table in its own order.
-			ContactsFormShow(gMainForm, mDSlistRelsExt.Tables("RelsListExt").Rows(R)("Type"), mDSlistRelsExt.Tables("RelsListExt").Rows(R)("IDContact"))
+			' The grid row index points into the grid's own list, which its column sort can reorder.
+			Dim drv As DataRowView = CType(CType(BindingContext(mDSlistRelsExt, "RelsListExt"), CurrencyManager).List, DataView)(R)
+			ContactsFormShow(gMainForm, drv("Type"), drv("IDContact"))
 		Catch ex As Exception
 			msg("Error showing related contact:", "cmdRelShow_Click", ex)
 		End Try
@@ -79,7 +83,8 @@ Partial Public Class ContactForm
 			If iRow < 0 Then Exit Sub
 
 			Dim dr As DataRow
-			dr = mDSlistRelsExt.Tables("RelsListExt").Rows(iRow)
+			' The grid's own list, which its column sort can reorder, holds the row at this index.
+			dr = CType(CType(BindingContext(mDSlistRelsExt, "RelsListExt"), CurrencyManager).List, DataView)(iRow).Row
 
 			' bring up form
 			r = New frmRel()
@@ -406,6 +411,10 @@ Partial Public Class ContactForm
 		txtTown.Text = txtPostTown.Text
 		txtState.Text = txtPostState.Text
 		txtPostCode.Text = txtPostPostCode.Text
+		' A bound box writes its text to the contact only when it is left, so the copies are written here.
+		For Each c As Control In New Control() {txtStreet1, txtStreet2, txtTown, txtState, txtPostCode}
+			c.DataBindings(0).WriteValue()
+		Next
 	End Sub
 
 	Private Sub VScrolllist_Scroll(ByVal sender As Object, ByVal e As System.Windows.Forms.ScrollEventArgs) Handles VScrolllist.Scroll
