@@ -404,6 +404,7 @@ Public Class frmRel
                                 AddHandler thisControl.DataBindings.Item(0).Format, _
                                     New ConvertEventHandler(AddressOf DateFormatter)
                             End If
+                            AddHandler thisControl.DataBindings.Item(0).Parse, AddressOf Parser
                         End If
                     End If
                 End If
@@ -416,7 +417,8 @@ Public Class frmRel
     Private Sub Parser(ByVal sender As Object, _
                        ByVal cevent As ConvertEventArgs)
         Try
-            If cevent.GetType() Is GetType(System.DBNull) Then Exit Sub  'ok.. its fine no value
+            ' An empty box stays Null (Mono's binding would turn "" into the date 1/1/0001).
+            If IsDBNull(cevent.Value) OrElse CStr(cevent.Value) = "" Then cevent.Value = DBNull.Value : Exit Sub
             If cevent.DesiredType Is GetType(System.Int32) Then
                 ' See if a numeric input has been made
                 If Not IsNumeric(cevent.Value) Then
