@@ -4,35 +4,10 @@
 ''' are put in with plain SQL through sqlite3.
 ''' </summary>
 Public Class DataTests
-    Private Shared Function Sql(ByVal text As String) As String
-        Dim p As New Process
-        p.StartInfo = New ProcessStartInfo("sqlite3", "zaltefen.mdb") With {.UseShellExecute = False, .RedirectStandardInput = True, .RedirectStandardOutput = True}
-        p.Start()
-        p.StandardInput.Write(text) : p.StandardInput.Close()
-        Dim result As String = p.StandardOutput.ReadToEnd().TrimEnd(ControlChars.Lf)
-        p.WaitForExit()
-        Return result
-    End Function
-
     Private Shared Sub Loaded()
         TestEnv.Fresh()
         Call New cm().LoadData()
     End Sub
-
-    ' A new contact as ContactForm.cmdNew makes it and ContactsSave stores it; returns its ID.
-    Private Shared Function ContactNew(ByVal type As Integer, ByVal last As String, ByVal first As String) As Integer
-        Dim ds As DataSet = gContact.DatasetGet(True, #1/1/1990#, #1/1/2090#, 0, type, 0)
-        Dim paras(43) As Object
-        paras(0) = -1 : paras(1) = type : paras(28) = enumStatus4.Enquiry4
-        paras(37) = 0 : paras(38) = 0 : paras(39) = 0 : paras(40) = 0 : paras(21) = "M"
-        With ds.Tables("Contacts")
-            .Rows.Add(paras)
-            .Rows(0)("LastName") = last : .Rows(0)("FirstName") = first
-            .Rows(0)("EnquiryDate") = #3/1/2025#
-        End With
-        Assert.True(gContact.DatasetSave(ds.GetChanges))
-        Return CInt(Sql("SELECT ID FROM tblContacts WHERE LastName = '" & last & "';"))
-    End Function
 
     <Fact>
     Public Sub ContactSaveListsTheNewContactWithItsStandardEntriesAndLogsEveryChange()

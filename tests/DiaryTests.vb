@@ -24,29 +24,6 @@ Public Class DiaryTests
         main.Dispose()
     End Sub
 
-    Private Shared Function Sql(ByVal text As String) As String
-        Dim p As New Process
-        p.StartInfo = New ProcessStartInfo("sqlite3", "zaltefen.mdb") With {.UseShellExecute = False, .RedirectStandardInput = True, .RedirectStandardOutput = True}
-        p.Start()
-        p.StandardInput.Write(text) : p.StandardInput.Close()
-        Dim result As String = p.StandardOutput.ReadToEnd().TrimEnd(ControlChars.Lf)
-        p.WaitForExit()
-        Return result
-    End Function
-
-    ' A mentee as ContactForm.cmdNew makes it and ContactsSave stores it (with its standard
-    ' entries: "get birthday" today, "Follow up the enquiry" in 14 days); returns its ID.
-    Private Shared Function MenteeNew(ByVal last As String) As Integer
-        Dim ds As DataSet = gContact.DatasetGet(True, #1/1/1990#, #1/1/2090#, 0, 2, 0)
-        Dim paras(43) As Object
-        paras(0) = -1 : paras(1) = 2 : paras(28) = enumStatus4.Enquiry4
-        paras(37) = 0 : paras(38) = 0 : paras(39) = 0 : paras(40) = 0 : paras(21) = "M"
-        ds.Tables("Contacts").Rows.Add(paras)
-        ds.Tables("Contacts").Rows(0)("LastName") = last : ds.Tables("Contacts").Rows(0)("FirstName") = "Ann"
-        Assert.True(gContact.DatasetSave(ds.GetChanges))
-        Return CInt(Sql("SELECT ID FROM tblContacts WHERE LastName = '" & last & "';"))
-    End Function
-
     ' File > Diary, as the user chooses it.
     Private Function DiaryOpen() As frmDiary
         main.mnuDiary.PerformClick()
@@ -106,7 +83,7 @@ Public Class DiaryTests
 
     <Fact>
     Public Sub FileDiaryOpensTheWindowAndItsFiltersGoAndToDoChooseTheEntries()
-        Dim anna As Integer = MenteeNew("Smith"), ben As Integer = MenteeNew("Jones")
+        Dim anna As Integer = ContactNew(2, "Smith", "Ann"), ben As Integer = ContactNew(2, "Jones", "Ann")
         Sql("INSERT INTO tblRelationships (Type, IDparent, IDchild, Status) VALUES (2, " & anna & ", " & ben & ", 10);" &
             "INSERT INTO tblDiary (Text, [Date], SubjectID, SubjectTypeID, CategoryID, TypeID, StatusID, isLog) VALUES ('Family meeting', date('now', 'localtime', '+3 days'), (SELECT ID FROM tblRelationships), 2, 2, 3, 1, 0);" &
             "UPDATE tblDiary SET StatusID = 2 WHERE SubjectID = " & anna & " AND TypeID = 7;")
@@ -143,8 +120,8 @@ Public Class DiaryTests
 
     <Fact>
     Public Sub ContactsDiaryButtonOpensTheDiaryOnThatContact()
-        MenteeNew("Smith")
-        Dim ben As Integer = MenteeNew("Jones")
+        ContactNew(2, "Smith", "Ann")
+        Dim ben As Integer = ContactNew(2, "Jones", "Ann")
         Dim c As ContactForm = CType(helpers.ContactsFormShow(main, 2, ben), ContactForm)
         c.cmdDiary.PerformClick()
         Dim f As frmDiary = main.MdiChildren.OfType(Of frmDiary).Single()
@@ -156,7 +133,7 @@ Public Class DiaryTests
 
     <Fact>
     Public Sub AClickedEntryIsEditedAndSaveStoresAndLogsItCancelDiscardsCloseAsksAndHides()
-        MenteeNew("Jones")
+        ContactNew(2, "Jones", "Ann")
         Dim f As frmDiary = DiaryOpen()
         f.dpFdateLast.Value = Today.AddDays(30) : f.cmdFilter.PerformClick()
         Dim id As Integer = Rows(f)(0)("ID"), id2 As Integer = Rows(f).Single(Function(r) Word(r) = "Follow")("ID")
@@ -194,7 +171,7 @@ Public Class DiaryTests
 
     <Fact>
     Public Sub TheGridsNewRowMakesANewEntryAfterTheEditorsValidation()
-        MenteeNew("Jones")
+        ContactNew(2, "Jones", "Ann")
         Dim f As frmDiary = DiaryOpen()
         f.cmdFilter.PerformClick()
         ' OK with no category: the message, then Yes to re-edit keeps the editor open.
@@ -220,7 +197,7 @@ Public Class DiaryTests
 
     <Fact>
     Public Sub DeleteInTheEditorDeletesTheRowAndSaveRemovesItAndLogsIt()
-        MenteeNew("Jones")
+        ContactNew(2, "Jones", "Ann")
         Dim f As frmDiary = DiaryOpen()
         f.cmdFilter.PerformClick()
         Dim id As Integer = Rows(f)(0)("ID")

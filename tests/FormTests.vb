@@ -26,16 +26,6 @@ Public Class FormTests
         main.Dispose()
     End Sub
 
-    Private Shared Function Sql(ByVal text As String) As String
-        Dim p As New Process
-        p.StartInfo = New ProcessStartInfo("sqlite3", "zaltefen.mdb") With {.UseShellExecute = False, .RedirectStandardInput = True, .RedirectStandardOutput = True}
-        p.Start()
-        p.StandardInput.Write(text) : p.StandardInput.Close()
-        Dim result As String = p.StandardOutput.ReadToEnd().TrimEnd(ControlChars.Lf)
-        p.WaitForExit()
-        Return result
-    End Function
-
     ' A contact as the contacts form stores it (initial contact 1 March 2024); returns its ID.
     Private Shared Function Contact(type As Integer, last As String, Optional first As String = "Ann", Optional status As Integer = 1, Optional gender As String = "F",
                                     Optional dob As Date = Nothing, Optional town As String = "", Optional postcode As String = "", Optional skills As String = "") As Integer
