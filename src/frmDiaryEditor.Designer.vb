@@ -278,8 +278,8 @@ Partial Public Class frmDiaryEditor
         Me.Controls.Add(Me.GroupBox1)
         Me.Controls.Add(Me.btnCancel)
         Me.Controls.Add(Me.btnOK)
-        Me.Controls.Add(Me.txt)
         Me.Controls.Add(Me.cmdDelete)
+        Me.Controls.Add(Me.txt)
         Me.Controls.Add(Me.Label1)
         Me.MaximizeBox = False
         Me.MinimizeBox = False
