@@ -17,18 +17,11 @@ Imports Mono.Data.Sqlite
 Namespace Global.System.Data.OleDb
 
     Public Enum OleDbType
-        BigInt = 20
-        [Boolean] = 11
         Currency = 6
         [Date] = 7
         DBDate = 133
-        [Double] = 5
         [Integer] = 3
-        [Single] = 4
-        SmallInt = 2
-        VarChar = 200
         VarWChar = 202
-        WChar = 130
     End Enum
 
     Public Class OleDbCommand

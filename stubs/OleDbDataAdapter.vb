@@ -1,11 +1,10 @@
 ' Stands in for the Jet engine's OLE DB provider (System.Data.OleDb), handing the work to SQLite
-' through Mono.Data.Sqlite. This file: the data adapter and its RowUpdating/RowUpdated events.
+' through Mono.Data.Sqlite. This file: the data adapter and its RowUpdated event.
 Imports System.Data.Common
 
 Namespace Global.System.Data.OleDb
 
     Public Delegate Sub OleDbRowUpdatedEventHandler(ByVal sender As Object, ByVal e As OleDbRowUpdatedEventArgs)
-    Public Delegate Sub OleDbRowUpdatingEventHandler(ByVal sender As Object, ByVal e As OleDbRowUpdatingEventArgs)
 
     Public NotInheritable Class OleDbRowUpdatedEventArgs
         Inherits RowUpdatedEventArgs
@@ -15,21 +14,12 @@ Namespace Global.System.Data.OleDb
         End Sub
     End Class
 
-    Public NotInheritable Class OleDbRowUpdatingEventArgs
-        Inherits RowUpdatingEventArgs
-
-        Public Sub New(ByVal dataRow As DataRow, ByVal command As IDbCommand, ByVal statementType As StatementType, ByVal tableMapping As DataTableMapping)
-            MyBase.New(dataRow, command, statementType, tableMapping)
-        End Sub
-    End Class
-
     ' DbDataAdapter does the filling and updating (by SourceColumn and SourceVersion); this class
-    ' types its commands and raises RowUpdating/RowUpdated with the OleDb event arguments.
+    ' types its commands and raises RowUpdated with the OleDb event arguments.
     Public Class OleDbDataAdapter
         Inherits DbDataAdapter
 
         Public Event RowUpdated As OleDbRowUpdatedEventHandler
-        Public Event RowUpdating As OleDbRowUpdatingEventHandler
 
         Public Sub New()
         End Sub
@@ -78,16 +68,8 @@ Namespace Global.System.Data.OleDb
             Return New OleDbRowUpdatedEventArgs(dataRow, command, statementType, tableMapping)
         End Function
 
-        Protected Overrides Function CreateRowUpdatingEvent(ByVal dataRow As DataRow, ByVal command As IDbCommand, ByVal statementType As StatementType, ByVal tableMapping As DataTableMapping) As RowUpdatingEventArgs
-            Return New OleDbRowUpdatingEventArgs(dataRow, command, statementType, tableMapping)
-        End Function
-
         Protected Overrides Sub OnRowUpdated(ByVal value As RowUpdatedEventArgs)
             RaiseEvent RowUpdated(Me, CType(value, OleDbRowUpdatedEventArgs))
-        End Sub
-
-        Protected Overrides Sub OnRowUpdating(ByVal value As RowUpdatingEventArgs)
-            RaiseEvent RowUpdating(Me, CType(value, OleDbRowUpdatingEventArgs))
         End Sub
     End Class
 
