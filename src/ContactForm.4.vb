@@ -526,7 +526,8 @@ Partial Public Class ContactForm
                     cmbStatus.DataBindings.Add("SelectedValue", mDS.Tables("Contacts"), "Status")
 
                 ElseIf c.Name = "cmbFStatus" Then
-                    cmbFStatus.DataSource = mDS.Tables("tblStatus")
+                    ' A list of its own, so the filter's choice does not move the contact's status.
+                    cmbFStatus.DataSource = mDS.Tables("tblStatus").Copy()
 
                 ElseIf c.Name = "cmbAddType" Then
                     cmbAddType.DataSource = mDS.Tables("tblContactTypes")

@@ -406,15 +406,18 @@ Partial Public Class ContactForm
 
 	Private Sub cmdPostSame_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdPostSame.Click
 		'copy postal address to street address
+		' A bound box writes its text to the contact only when it is left, so each copy is written
+		' here, before the next is made: a write reloads the other boxes from the contact.
 		txtStreet1.Text = txtPostStreet1.Text
+		txtStreet1.DataBindings(0).WriteValue()
 		txtStreet2.Text = txtPostStreet2.Text
+		txtStreet2.DataBindings(0).WriteValue()
 		txtTown.Text = txtPostTown.Text
+		txtTown.DataBindings(0).WriteValue()
 		txtState.Text = txtPostState.Text
+		txtState.DataBindings(0).WriteValue()
 		txtPostCode.Text = txtPostPostCode.Text
-		' A bound box writes its text to the contact only when it is left, so the copies are written here.
-		For Each c As Control In New Control() {txtStreet1, txtStreet2, txtTown, txtState, txtPostCode}
-			c.DataBindings(0).WriteValue()
-		Next
+		txtPostCode.DataBindings(0).WriteValue()
 	End Sub
 
 	Private Sub VScrolllist_Scroll(ByVal sender As Object, ByVal e As System.Windows.Forms.ScrollEventArgs) Handles VScrolllist.Scroll

@@ -282,6 +282,16 @@ Public Class FormTests
                          Return String.Join(" ", Names(f).Select(Function(n) n.Split(","c)(0)))
                      End Function
 
+        ' The filter's status is its own choice: the contact's status stays, and an edit pending is
+        ' saved as it was typed.
+        Type(f.txtMobile, "0400 111 222")
+        f.cmbFStatus.SelectedValue = 10
+        Assert.Equal("1", CStr(f.cmbStatus.SelectedValue))
+        Answers.Enqueue("Yes")
+        Assert.Equal("Smith", filter({f.chkFstatus}))
+        Assert.Equal("1|0400 111 222", Sql("SELECT Status, Mobile FROM tblContacts WHERE LastName = 'Adams';"))
+        Shown.Clear()
+
         f.txtFTown.Text = "ich"
         Assert.Equal("Adams Clark", filter({f.chkFtown}))
         Assert.Equal(" Town LIKE '*ich*'", f.mFilter)
@@ -320,6 +330,16 @@ Public Class FormTests
         Answers.Enqueue("Yes")
         f.cmdSave.PerformClick()
         Assert.Equal("PO Box 12||Carlton|VIC|3053", Sql("SELECT Street1, Street2, Town, State, Postcode FROM tblContacts WHERE ID = " & id & ";"))
+        ' Two new contacts in a row, each copied before its save.
+        For Each last As String In {"Jones", "Lee"}
+            Click(f, f.tabBasics, f.cmdNew)
+            Type(f.txtSurname, last) : Type(f.txtDateInitial, "3/1/2024")
+            Type(f.txtPostStreet1, "PO Box 2") : Type(f.txtPostTown, "Hobart") : Type(f.txtPostState, "TAS") : Type(f.txtPostPostCode, "7000")
+            Click(f, f.tabAddress, f.cmdPostSame)
+            Answers.Enqueue("Yes")
+            f.cmdSave.PerformClick()
+            Assert.Equal("PO Box 2||Hobart|TAS|7000", Sql("SELECT Street1, Street2, Town, State, Postcode FROM tblContacts WHERE LastName = '" & last & "';"))
+        Next
     End Sub
 
     <Fact>
