@@ -304,9 +304,10 @@ Public Class frmDiary
                     ' Only changed rows are sent. AcceptChanges then marks them unchanged so they
                     ' are not sent again.
                     ds = mDS.GetChanges
-                    gDiary.DSsave(ds)
-                    ' Runs only after DSsave returns. If DSsave throws, the rows stay pending and
-                    ' the error is logged.
+                    ' Runs only after DSsave reports success. After a failure (DSsave has shown
+                    ' and logged it) the rows stay pending and False tells the caller not to
+                    ' reload over them.
+                    If Not gDiary.DSsave(ds) Then Return False
                     mDS.AcceptChanges()
 
                 End If
@@ -352,7 +353,7 @@ Public Class frmDiary
 #Region "Grid events"
     Private Sub cmdSave_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdSave.Click
         Try
-            DataSave()
+            If Not DataSave() Then Exit Sub
             ' FilteredShow runs DataSave again. After a Yes there are no changes left, so it does
             ' not ask a second time.
             FilteredShow("")
@@ -472,8 +473,9 @@ Public Class frmDiary
             Loading = True
 
             ' "Refresh" skips the save, so DataShow's Clear throws away unsaved edits. That is how
-            ' Cancel discards changes. Every other call first asks whether to save.
-            If How <> "Refresh" Then DataSave()
+            ' Cancel discards changes. Every other call first asks whether to save, and a failed
+            ' save leaves the entries on screen as they are.
+            If How <> "Refresh" AndAlso Not DataSave() Then Return False
             If How = "ToDo" Then FilterSet(How, #1/1/1990#, #1/1/2090#, 0, 0, 0, 0, 0)
 
             If Me.chkRels.Checked = True Then iOptions = enumDiaryDSOptions11.DiaryEntriesIncRels11

@@ -144,6 +144,19 @@ Public Class DiaryTests
         ' The editor showed the entry, and OK wrote its values back to the row.
         Assert.Equal({"Contacts", "Mentee", "Jones, Ann", "Birthday"}, {ed.cmbSubjectCategory.Text, ed.cmbSubjectType.Text, ed.cmbSubjectName.Text, ed.cmbEntryType.Text})
         Assert.Equal({"Phoned, no answer", "No Action", "3"}, {Rows(f)(0)("Text"), Rows(f)(0)("Status"), Rows(f)(0)("StatusID").ToString})
+        ' A save the database refuses (Save, then Go) reports it and keeps the edit on screen.
+        Sql("CREATE TRIGGER refuse BEFORE UPDATE ON tblDiary BEGIN SELECT RAISE(ABORT, 'disk is full'); END;")
+        For Each b As Button In {f.cmdSave, f.cmdFilter}
+            TestEnv.Answers.Enqueue("Yes")
+            b.PerformClick()
+            Assert.Equal("Phoned, no answer", Rows(f)(0)("Text"))
+        Next
+        Sql("DROP TRIGGER refuse;")
+        Assert.Contains("disk is full", LogText())
+        File.Delete(gLogname)
+        Dim asked As String = "Do you want to save the edited entries?"
+        Assert.Equal({asked, "Error saving Diary data:", asked, "Error saving Diary data:"}, Shown.Select(Function(t) t.Split(ControlChars.Cr)(0)))
+        Shown.Clear()
         TestEnv.Answers.Enqueue("Yes")
         f.cmdSave.PerformClick()
         Assert.Equal("Do you want to save the edited entries?", Shown.Single())
