@@ -207,7 +207,12 @@ Public Class Diary
         ' describe what changed.
         DScopy = DS.Copy()
         Try
+            ' The new rows of both, in the same order: Update gives those of DS the IDs the
+            ' database assigns (updateresults), and the copy's rows take them for the log.
+            Dim added() As DataRow = DS.Tables("Diary").Select("", "", DataViewRowState.Added)
+            Dim addedCopy() As DataRow = DScopy.Tables("Diary").Select("", "", DataViewRowState.Added)
             mDA.Update(DS, "Diary")
+            For i As Integer = 0 To added.Length - 1 : addedCopy(i)(0) = added(i)(0) : Next
             ' Logging runs only after Update succeeds, and it goes through gDiary rather than this
             ' instance. ChangesLog catches and logs its own errors, so DSsave still returns True
             ' when logging fails.
@@ -339,6 +344,9 @@ Public Class Diary
         If args.Row.HasErrors Then
             msg(args.Row.RowError.ToString(), "updateResults")
         End If
+        ' An inserted row takes the ID the database gave it in place of its temporary negative
+        ' one, so the same row can be updated or deleted later.
+        If args.Errors Is Nothing And args.StatementType = StatementType.Insert Then args.Row("ID") = New OleDbCommand("SELECT @@IDENTITY", mConn).ExecuteScalar()
     End Sub
 
     '  ChangesLog

@@ -1,7 +1,8 @@
 ' Stands in for the Jet engine's OLE DB provider (System.Data.OleDb), handing the work to SQLite
 ' through Mono.Data.Sqlite. This file: the command, its parameters and OleDbType.
 '   Text            Jet SQL as written: ? bound by position; "A & B" on simple operands becomes
-'                   (IFNULL(A,'') || IFNULL(B,'')), Jet's concatenation where Null counts as "".
+'                   (IFNULL(A,'') || IFNULL(B,'')), Jet's concatenation where Null counts as "";
+'                   @@IDENTITY, the ID of the connection's last insert, becomes last_insert_rowid().
 '   TableDirect     SELECT * FROM [CommandText].
 '   StoredProcedure the saved query MSysQueries(Name, SQL) named by CommandText, in SQLite SQL
 '                   whose ?1..?n take the 1st..nth parameter of the command.
@@ -203,6 +204,7 @@ Namespace Global.System.Data.OleDb
         Private Shared Function Translate(ByVal sql As String, ByVal jet As Boolean, ByVal used As List(Of Integer)) As String
             Dim toks As New List(Of String)
             Dim n As Integer = 0
+            If jet Then sql = Regex.Replace(sql, "@@IDENTITY\b", "last_insert_rowid()", RegexOptions.IgnoreCase)
             For Each m As Match In Tokens.Matches(sql)
                 Dim t As String = m.Value
                 If t.StartsWith("?") Then

@@ -99,6 +99,19 @@ Public Class DataTests
         Assert.Equal({"Modified", "Deleted"}, logs.Rows.Cast(Of DataRow).Select(Function(l) l("Text").ToString.Split(Environment.NewLine)(0)))
         Assert.Equal({edited, deleted}, logs.Rows.Cast(Of DataRow).Select(Function(l) CInt(l("LogDiaryID"))))
         Assert.Equal(1, count(enumDiaryDSOptions11.DiaryEntries11, mentee))
+
+        ' A new entry saved, then edited and saved again in the same DataSet (accepted as
+        ' frmDiary.DataSave does): it is found under the ID the database gave it, which its
+        ' "Added" log names too.
+        ds.AcceptChanges()
+        r = ds.Tables("Diary").NewRow
+        r("Text") = "Second meeting" : r("Date") = #7/8/2025# : r("SubjectID") = mentee : r("SubjectTypeID") = 2 : r("TypeID") = 3
+        ds.Tables("Diary").Rows.Add(r)
+        Assert.True(gDiary.DSsave(ds))
+        r("Text") = "Second meeting, at school"
+        Assert.True(gDiary.DSsave(ds))
+        Assert.Equal("Second meeting, at school", Sql("SELECT Text FROM tblDiary WHERE ID = " & r("ID").ToString & ";"))
+        Assert.Equal("Added|Modified", Sql("SELECT group_concat(substr(Text, 1, instr(Text, char(10)) - 1), '|') FROM tblDiary WHERE isLog = 1 AND LogDiaryID = " & r("ID").ToString & ";"))
         Assert.Equal("", LogText())
     End Sub
 

@@ -203,7 +203,8 @@ Public Class DiaryTests
         TestEnv.Answers.Enqueue("Yes")
         f.cmdSave.PerformClick()
         Assert.Equal(Today.ToString("yyyy-MM-dd") & " 00:00:00|0|0|3|4|1|0", Sql("SELECT [Date], SubjectID, SubjectTypeID, CategoryID, TypeID, StatusID, isLog FROM tblDiary WHERE Text = 'Wrote to the school';"))
-        Assert.StartsWith("Added", Sql("SELECT Text FROM tblDiary WHERE isLog = 1 AND CategoryID = 3;"))
+        Dim id As String = Sql("SELECT ID FROM tblDiary WHERE Text = 'Wrote to the school';")
+        Assert.StartsWith("Added", Sql("SELECT Text FROM tblDiary WHERE isLog = 1 AND CategoryID = 3 AND LogDiaryID = " & id & ";"))
         Assert.Contains("Wrote to the school", Rows(f).Select(Function(r) r("Text").ToString))
         Assert.DoesNotContain("<exception", LogText())
     End Sub
