@@ -42,7 +42,7 @@ Partial Public Class frmDiaryEditor
         Try
             Me.SuspendLayout()
             Dim MyToolTip As Object = New ToolTip() : MyToolTip.SetToolTip(btnOK, "Changes will not actually be saved until you click the 'Save' button on the main Diary form")
-            mEntryID = EntryID : mCategoryID = CategoryID : mDate = dDate : mText = Text : mSubjectID = SubjectID : mSubjectTypeID = SubjectTypeID : mStatusID = StatusID : mTypeID = TypeID
+            mValid = True : mEntryID = EntryID : mCategoryID = CategoryID : mDate = dDate : mText = Text : mSubjectID = SubjectID : mSubjectTypeID = SubjectTypeID : mStatusID = StatusID : mTypeID = TypeID
             LookupsFill()
             txt.Text = Text
             dpEntryDate.Value = dDate : lblDate.Text = dDate.ToShortDateString
@@ -55,7 +55,7 @@ Partial Public Class frmDiaryEditor
             PropertiesSet()
             ' mValid becomes False after any error here or in a later handler, and OK then refuses
             ' to save.
-            DataShow = True : mValid = True
+            DataShow = True
         Catch Ex As Exception : mValid = False : msg("Error showing diary entry", "DataShow", Ex)
         Finally
             Me.ResumeLayout()
@@ -255,7 +255,9 @@ Partial Public Class frmDiaryEditor
     Private Function SubjectNameShow(ByVal CategoryID As Integer, ByVal SubjectTypeID As Integer, ByVal SubjectID As Integer) As Boolean
         Dim Str As String : Dim Str2 As String : Dim Str3 As String : Dim ds As DataSet : Dim Found As Boolean = False
         Try
-            If SubjectTypeID < 1 Then
+            If CategoryID = 3 Then
+                ' A note has no subject: SubjectTypeShow has shown its label and hint.
+            ElseIf SubjectTypeID < 1 Then
                 cmbSubjectName.SelectedIndex = -1 : cmbSubjectName.Visible = False : cmbSubjectName.SelectedIndex = -1
                 lblSubjectName.Text = "Unknown Subject Type" : lblSubjectNote.Visible = False : lblSubjectMsg.Visible = False
             ElseIf CategoryID = 1 Or CategoryID = 2 Then

@@ -206,6 +206,13 @@ Public Class DiaryTests
         Dim id As String = Sql("SELECT ID FROM tblDiary WHERE Text = 'Wrote to the school';")
         Assert.StartsWith("Added", Sql("SELECT Text FROM tblDiary WHERE isLog = 1 AND CategoryID = 3 AND LogDiaryID = " & id & ";"))
         Assert.Contains("Wrote to the school", Rows(f).Select(Function(r) r("Text").ToString))
+        ' Opened again, the saved note shows as a note.
+        Dim seen As String() = Nothing
+        Click(f, Pos(f, CInt(id)), Sub(e)
+                                        seen = {e.lblSubjectName.Text, e.lblSubjectNote.Visible.ToString}
+                                        e.btnCancel.PerformClick()
+                                    End Sub)
+        Assert.Equal({"Note", "True"}, seen)
         Assert.DoesNotContain("<exception", LogText())
     End Sub
 
