@@ -308,7 +308,7 @@ Partial Public Class ContactForm
 
             ' Pushes values still held in the bound controls into the row, so HasChanges can see
             ' them.
-            BindingContext(mDS, "Contacts").EndCurrentEdit()
+            BindingContext(mDS.Tables("Contacts")).EndCurrentEdit()
 
             If mDS.HasChanges Then
                 MsgRes = MsgBox("Do you want to save your changes?", MsgBoxStyle.YesNo)

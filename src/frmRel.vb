@@ -243,7 +243,7 @@ Public Class frmRel
             ' Moving focus to the OK button first makes the control being edited push its value
             ' into the row, and EndCurrentEdit then commits the row, so HasChanges sees the last
             ' keystrokes.
-            BindingContext.Item(mDSrel, "Rels").EndCurrentEdit()
+            BindingContext.Item(mDSrel.Tables("Rels")).EndCurrentEdit()
 
             'set up the actions based on changes in the dataset    
             If mDSrel.HasChanges() Then
@@ -254,9 +254,12 @@ Public Class frmRel
                         System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.WaitCursor
                         dsTemp = mDSrel.GetChanges
                         ' A save counts as failed only when DatasetSave returns Nothing. That
-                        ' sends the user to the re-edit prompt below.
+                        ' sends the user to the re-edit prompt below. A good save is accepted
+                        ' here, so it is neither asked nor sent again.
                         If gRel.DatasetSave(dsTemp) Is Nothing Then
                             ReEditOK = False
+                        Else
+                            mDSrel.AcceptChanges()
                         End If
                     Else
                         ReEditOK = False

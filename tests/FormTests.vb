@@ -356,7 +356,9 @@ Public Class FormTests
                       Dim r As frmRel = CType(d, frmRel)
                       mSeen.AddRange({r.Text, r.lblParentName.Text, r.cmbChild.Text})
                       Type(r.TextBox1, "5/1/2024") : Type(r.TextBox2, "") : Type(r.cmbStatus, 20) : Type(r.txtComment, "weekly")
+                      ' OK double-clicked: the saved relationship is neither asked about nor saved again.
                       r.cmdOK.PerformClick()
+                      Answers.Enqueue("No") : r.cmdOK.PerformClick() : Answers.Clear()
                   End Sub
         Answers.Enqueue("Yes")
         f.cmdRelAdd.PerformClick()
