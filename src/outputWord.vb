@@ -360,6 +360,8 @@ body:
             ' Word is not made visible here, so it stays minimised as DocNew left it.
             msWord.Documents.Save(noprompt:=True)
 
+            Return True
+
         Catch ex As Exception
             msg("Error creating relations document '" & NewFileName & "':", "Relations", ex)
 
