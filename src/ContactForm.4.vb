@@ -365,7 +365,7 @@ Partial Public Class ContactForm
                 If wasEditingWithReturnCodeAsTrue Then
                     ' Saving is still True here, so the ContactsSave call at the start of
                     ' ContactsShow returns at once.
-                    ContactsShow(mType, mTypeName, 0, mDS.Tables(0).DefaultView.RowFilter)
+                    ContactsShow(mType, mTypeName, 0, mFilter)
                 End If
             End If
             Saving = False

@@ -47,6 +47,7 @@ Partial Public Class cm
         Catch ex As Exception
             msg("Error editing options:", "mnuOptions_Click", ex)
         Finally
+            If Not f Is Nothing Then f.Dispose()
             f = Nothing
         End Try
     End Sub
@@ -260,7 +261,7 @@ Partial Public Class cm
             ' Late bound through COM, so Navigate and Visible are resolved only at run time
             ' and a misspelt member fails then.
             ie = CreateObject("InternetExplorer.Application")
-            s = "Content-Type: application/x-www-form-urlencoded" & vbLf & vbCr
+            s = "Content-Type: application/x-www-form-urlencoded" & vbCrLf
             ' Navigate sends this byte array as the request body, which makes the request a
             ' POST.
             x = PackBytes(gPostData)

@@ -72,7 +72,7 @@ Public Class frmOptions
             msgboxanswer = MsgBox("There were problems while saving your options. Do you want to re-edit?", _
             MsgBoxStyle.YesNo)
 
-            If msgboxanswer = MsgBoxResult.Yes Then
+            If msgboxanswer <> MsgBoxResult.Yes Then
                 Me.DialogResult = Windows.Forms.DialogResult.Cancel
             End If
         Finally

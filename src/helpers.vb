@@ -305,7 +305,7 @@ Module helpers
                     s.AppendFormat("  <{0}>" & vbCrLf, p.Name)
                     If dbEC.Count > 0 Then
                         For j = 0 To dbEC.Count - 1 'display message thrown by data layer
-                            s.AppendFormat("    <OleDBError index='{0}'>{1}</OleDBError> " & vbCrLf, j.ToString, dbEC.Item(j).Message & "; " & dbEC.Item(j).NativeError.ToString & "; " & dbEC.Item(j).Source & "; " & dbEC.Item(j).SQLState)
+                            s.AppendFormat("    <OleDBError index='{0}'>{1}</OleDBError> " & vbCrLf, j.ToString, Security.SecurityElement.Escape(dbEC.Item(j).Message) & "; " & dbEC.Item(j).NativeError.ToString & "; " & dbEC.Item(j).Source & "; " & dbEC.Item(j).SQLState)
                         Next
                     End If
                     s.AppendFormat("  </{0}> " & vbCrLf, p.Name)
@@ -316,7 +316,7 @@ Module helpers
                         Case "InnerException"
                             s.AppendFormat("  <{0}>{1}</{0}> " & vbCrLf, p.Name, ExToXML(aX.InnerException))
                         Case Else
-                            s.AppendFormat("  <{0}>{1}</{0}> " & vbCrLf, p.Name, p.GetValue(aX, Nothing).ToString)
+                            s.AppendFormat("  <{0}>{1}</{0}> " & vbCrLf, p.Name, Security.SecurityElement.Escape(p.GetValue(aX, Nothing).ToString))
                     End Select
                 End If
             Next
@@ -354,8 +354,8 @@ Module helpers
             If userNotify Then MsgBox(outstring)
             ' Each call appends one msg element, so the file is a sequence of elements with no
             ' single root.
-            outstring = "<msg date='" & Now.ToString & "' id='" & ID.ToString & "' type='" & Type.ToString & "' category='" & Category.ToString & "' source='" & Source & "'>" & vbCrLf
-            outstring &= "<text>" & message & "</text>" & vbCrLf
+            outstring = "<msg date='" & Now.ToString & "' id='" & ID.ToString & "' type='" & Type.ToString & "' category='" & Category.ToString & "' source='" & Security.SecurityElement.Escape(Source) & "'>" & vbCrLf
+            outstring &= "<text>" & Security.SecurityElement.Escape(message) & "</text>" & vbCrLf
             If Not e Is Nothing Then outstring &= ExToXML(e) & vbCrLf
             outstring &= "</msg>" & vbCrLf
 
