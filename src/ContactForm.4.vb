@@ -18,7 +18,7 @@ Partial Public Class ContactForm
             If Not ContactsSave() Then Exit Function
             Me.SuspendLayout()
             Select Case TypeID
-                Case enumContactTypes2.Client2, enumContactTypes2.All2
+                Case enumContactTypes.Client, enumContactTypes.All
                     cmdRelAdd.Enabled = False
                     cmbAddType.Enabled = False
                     Label42.Visible = False
@@ -166,7 +166,7 @@ Partial Public Class ContactForm
             paras(0) = -1 ' So that it can be saved
             paras(1) = mType
             ' By the default the user can edit everthing, so
-            paras(28) = enumStatus4.Enquiry4 ' status
+            paras(28) = enumStatus.Enquiry ' status
             ' And not referee files for new contacts
             paras(37) = 0
             paras(38) = 0
@@ -441,21 +441,21 @@ Partial Public Class ContactForm
                     ' Required dates build up with status. Pending and above need Applied, Current
                     ' and above also need Accepted, and Finished and above also need a Finished
                     ' date.
-                    If r(28) >= enumStatus4.Pending4 Then
+                    If r(28) >= enumStatus.Pending Then
                         If TypeOf r(24) Is DBNull Then
                             msg += "You must enter an Applied date. " & vbCrLf
                         ElseIf r(24) < #1/1/1990# Or r(24) > #1/1/2100# Then
                             msg += "The Applied date is less than 1990 or greater than 2100. " & vbCrLf
                         End If
                     End If
-                    If r(28) >= enumStatus4.Current4 Then
+                    If r(28) >= enumStatus.Current Then
                         If TypeOf r(25) Is DBNull Then
                             msg += "You must enter an Accepted date. " & vbCrLf
                         ElseIf r(25) < #1/1/1990# Or r(25) > #1/1/2100# Then
                             msg += "The Accepted date is less than 1990 or greater than 2100. " & vbCrLf
                         End If
                     End If
-                    If r(28) >= enumStatus4.Finished4 Then
+                    If r(28) >= enumStatus.Finished Then
                         If TypeOf r(26) Is DBNull Then
                             msg += "You must enter an Finished date. " & vbCrLf
                         ElseIf r(26) < #1/1/1990# Or r(26) > #1/1/2100# Then
@@ -465,7 +465,7 @@ Partial Public Class ContactForm
                     ' Check status 
                     If TypeOf r(28) Is DBNull Then
                         msg += "You must select a status. " & vbCrLf
-                    ElseIf r(28) < enumStatus4.Enquiry4 Or r(28) > enumStatus4.Rejected4 Then
+                    ElseIf r(28) < enumStatus.Enquiry Or r(28) > enumStatus.Rejected Then
                         msg += "Invalid Status. " & vbCrLf
                     End If
                     ' Check contact type
@@ -473,8 +473,8 @@ Partial Public Class ContactForm
                         msg += "You must select a type for the contact. " & vbCrLf
                     ElseIf r(1) < 1 Then
                         msg += "Invalid contact type. " & vbCrLf
-                    ElseIf r(1) = enumContactTypes2.Mentor2 Then
-                        If r(28) = enumStatus4.Current4 Then
+                    ElseIf r(1) = enumContactTypes.Mentor Then
+                        If r(28) = enumStatus.Current Then
                             ' A mentor set to Current needs columns 37, 38 and 39 all set.
                             If Not (CBool(r(37)) And CBool(r(38)) And CBool(r(39))) Then
                                 msg += "The referee checks etc have not been done. " & vbCrLf

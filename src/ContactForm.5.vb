@@ -320,7 +320,7 @@ Partial Public Class ContactForm
 				dstemp.Tables(0).DefaultView.RowFilter = mFilter
 
 				sFilename = mTypeName & "Labels"
-				w.Labels(enumReportTypes6.LabelsAll6, dstemp.Tables(0), sFilename)
+				w.Labels(enumReportTypes.LabelsAll, dstemp.Tables(0), sFilename)
 			End If
 			Cursor.Current = Cursors.Default
 		Catch ex As Exception
@@ -346,7 +346,7 @@ Partial Public Class ContactForm
 				dstemp.Tables(0).DefaultView.RowFilter = mFilter
 
 				sFilename = mTypeName & "Labels"
-				w.Labels(enumReportTypes6.Labels6, dstemp.Tables(0), sFilename)
+				w.Labels(enumReportTypes.Labels, dstemp.Tables(0), sFilename)
 			End If
 			Cursor.Current = Cursors.Default
 
@@ -516,7 +516,7 @@ Partial Public Class ContactForm
 			DiaryForm.Show()
 
 			' Diary entries from 1990 up to 30 days after today are shown for this contact.
-			DiaryForm.Filter("", New Date(1990, 1, 1), Today.AddDays(30), mID, mType, 1, 0, 1, enumDiaryDSOptions11.DiaryEntries11)
+			DiaryForm.Filter("", New Date(1990, 1, 1), Today.AddDays(30), mID, mType, 1, 0, 1, enumDiaryDSOptions.DiaryEntries)
 		Catch ex As Exception
 			msg("Error opening Diary for contact:", "cmdDiary_Click", ex)
 		Finally

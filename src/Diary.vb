@@ -131,7 +131,7 @@ Public Class Diary
                             Optional ByVal datStart As Date = #1/1/1990#, Optional ByVal datEnd As Date = #1/1/2090#, _
                             Optional ByVal SubjectID As Integer = 0, Optional ByVal SubjectTypeID As Integer = 0, Optional ByVal StatusID As Integer = 0, _
                             Optional ByVal TypeID As Integer = 0, Optional ByVal CategoryID As Integer = 0, _
-                            Optional ByVal Options As enumDiaryDSOptions11 = enumDiaryDSOptions11.DiaryEntries11) As DataSet
+                            Optional ByVal Options As enumDiaryDSOptions = enumDiaryDSOptions.DiaryEntries) As DataSet
 
         Dim DS As New DataSet("DiaryDS")
 
@@ -521,8 +521,8 @@ Public Class Diary
             End If
 
             ' New rows get the schema, defaults and negative keys set by DSget. The inverted date
-            ' range and emptyset11 are passed through to the query.
-            DSinsert = DSget(False, #1/1/1990#, #1/1/1900#, -999, 0, 0, 0, 0, enumDiaryDSOptions11.emptyset11)
+            ' range and emptyset are passed through to the query.
+            DSinsert = DSget(False, #1/1/1990#, #1/1/1900#, -999, 0, 0, 0, 0, enumDiaryDSOptions.emptyset)
             oconMDBInsert = New OleDbConnection(gConnString)
             oconMDBInsert.Open()
             Do While readerDL.Read()
@@ -567,7 +567,7 @@ Public Class Diary
                                             row.Item(14) = SubjectTypeID
                                             row.Item(16) = .Item(3)
                                             row.Item(17) = SubjectCategoryID
-                                            row.Item(15) = enumDiaryRecType.InitialContact1
+                                            row.Item(15) = enumDiaryRecType.InitialContact
                                             row.Item(7) = .Item(4)
                                             row.Item(8) = 0
                                             row.Item(9) = gWinUser
@@ -584,7 +584,7 @@ Public Class Diary
                                     row.Item(14) = SubjectTypeID
                                     row.Item(16) = .Item(3)
                                     row.Item(17) = SubjectCategoryID
-                                    row.Item(15) = enumDiaryRecType.InitialContact1
+                                    row.Item(15) = enumDiaryRecType.InitialContact
                                     row.Item(7) = "get birthday - No birth date supplied for inserting " & _
                                         "periodic reminders into Diary - get a birth date and create Diary entries " & _
                                         "for next 10 years"
@@ -605,7 +605,7 @@ Public Class Diary
                                     row.Item(14) = SubjectTypeID
                                     row.Item(16) = .Item(3)
                                     row.Item(17) = SubjectCategoryID
-                                    row.Item(15) = enumDiaryRecType.InitialContact1
+                                    row.Item(15) = enumDiaryRecType.InitialContact
                                     row.Item(7) = .Item(4)
                                     row.Item(8) = 0
                                     row.Item(9) = gWinUser
@@ -622,7 +622,7 @@ Public Class Diary
                                 row.Item(14) = SubjectTypeID
                                 row.Item(16) = .Item(3)
                                 row.Item(17) = SubjectCategoryID
-                                row.Item(15) = enumDiaryRecType.InitialContact1
+                                row.Item(15) = enumDiaryRecType.InitialContact
                                 row.Item(7) = .Item(4)
                                 row.Item(8) = 0
                                 row.Item(9) = gWinUser

@@ -1,22 +1,21 @@
 ' enums from database
-Public Enum enumRelCols7
+Public Enum enumRelCols
     ''' <summary>
-    ''' Values are column ordinals, and the number ending each member matches its enum's number;
-    ''' reordering shifts every lookup by position.
+    ''' Values are column ordinals; reordering shifts every lookup by position.
     ''' </summary>
-    ID7 = 0
-    Type7 = 1
-    IDparent7 = 2
-    IDchild7 = 3
-    dateStart7 = 4
-    dateEnd7 = 5
-    Status7 = 6
-    Comment7 = 7
-    parentName7 = 8
-    childName7 = 9 ' is parent or child
-    TypeLiteral7 = 10
-    ChildTypeLiteral7 = 11
-    StatusLiteral7 = 12
+    ID = 0
+    Type = 1
+    IDparent = 2
+    IDchild = 3
+    dateStart = 4
+    dateEnd = 5
+    Status = 6
+    Comment = 7
+    parentName = 8
+    childName = 9 ' is parent or child
+    TypeLiteral = 10
+    ChildTypeLiteral = 11
+    StatusLiteral = 12
 End Enum
 
 
@@ -24,39 +23,39 @@ End Enum
 ''' Columns 0 to 9 are shown, 10 to 17 carry raw values for sorting and 18 to 29 hold relationship
 ''' counts.
 ''' </summary>
-Public Enum enumContactsListCols8
-    ID8 = 0
-    Name8 = 1
-    TypeLiteral8 = 2
-    StatusLiteral8 = 3
-    Email8 = 4
-    postStreet18 = 5
-    postStreet28 = 6
-    postTown8 = 7
-    postState8 = 8
-    postPostCode8 = 9
+Public Enum enumContactsListCols
+    ID = 0
+    Name = 1
+    TypeLiteral = 2
+    StatusLiteral = 3
+    Email = 4
+    postStreet1 = 5
+    postStreet2 = 6
+    postTown = 7
+    postState = 8
+    postPostCode = 9
     'fields used for sorting
-    Type8 = 10
-    LastName8 = 11
-    Status8 = 12
-    Town8 = 13
-    PostCode8 = 14
-    Age8 = 15
-    Gender8 = 16
-    Skills8 = 17
+    Type = 10
+    LastName = 11
+    Status = 12
+    Town = 13
+    PostCode = 14
+    Age = 15
+    Gender = 16
+    Skills = 17
     ' counts of relationships
-    Mentees8 = 18
-    Childs8 = 19
-    Employees8 = 20
-    SchoolStudents8 = 21
-    TeacherPupils8 = 22
-    Participants8 = 23
-    Mentors8 = 24
-    Parents8 = 25
-    Employers8 = 26
-    Schools8 = 27
-    Teachers8 = 28
-    Events8 = 29
+    Mentees = 18
+    Childs = 19
+    Employees = 20
+    SchoolStudents = 21
+    TeacherPupils = 22
+    Participants = 23
+    Mentors = 24
+    Parents = 25
+    Employers = 26
+    Schools = 27
+    Teachers = 28
+    Events = 29
 
 End Enum
 
@@ -64,159 +63,158 @@ End Enum
 ''' Values must equal the IDs stored in tblContactType; they are not consecutive, so a new member
 ''' takes its ID from the table.
 ''' </summary>
-Public Enum enumContactTypes2
+Public Enum enumContactTypes
     ' tblContactType --------------------
-    All2 = 0
-    Mentor2 = 1
-    Mentee2 = 2
-    Parent2 = 3
-    Client2 = 4
-    Teacher2 = 5
-    Person2 = 99
-    School2 = 104
-    Organisation2 = 106
-    Business2 = 108
-    Event2 = 110
+    All = 0
+    Mentor = 1
+    Mentee = 2
+    Parent = 3
+    Client = 4
+    Teacher = 5
+    Person = 99
+    School = 104
+    Organisation = 106
+    Business = 108
+    [Event] = 110
 End Enum
 
 ''' <summary>
 ''' Values must equal the IDs in tblStatus, not positions.
 ''' </summary>
-Public Enum enumStatus4
+Public Enum enumStatus
     ' tblStatus ------------------------
-    Enquiry4 = 1
-    Pending4 = 10
-    Current4 = 20
-    Finished4 = 80
-    Rejected4 = 90
+    Enquiry = 1
+    Pending = 10
+    Current = 20
+    Finished = 80
+    Rejected = 90
 End Enum
 
 ''' <summary>
 ''' Ordinals span several source tables, so a new field must leave every later ordinal matching its
 ''' column.
 ''' </summary>
-Public Enum enumContactCols5
-    ID5 = 0
-    Type5 = 1
-    FirstName5 = 2
-    OtherNames5 = 3
-    LastName5 = 4
-    Street15 = 5
-    Street25 = 6
-    Town5 = 7
-    State5 = 8
-    Postcode5 = 9
-    postStreet15 = 10
-    postStreet25 = 11
-    postTown5 = 12
-    postState5 = 13
-    postPostcode5 = 14
-    HomePhone5 = 15
-    WorkPhone5 = 16
-    Mobile5 = 17
-    Fax5 = 18
-    Email5 = 19
-    DOB5 = 20
-    Gender5 = 21
-    Skills5 = 22
-    EnquiryDate5 = 23
-    AppliedDate5 = 24
-    AcceptedDate5 = 25
-    DeregisteredDate5 = 26
-    Comment5 = 27
-    Status5 = 28
-    Referedfrom5 = 29
+Public Enum enumContactCols
+    ID = 0
+    Type = 1
+    FirstName = 2
+    OtherNames = 3
+    LastName = 4
+    Street1 = 5
+    Street2 = 6
+    Town = 7
+    State = 8
+    Postcode = 9
+    postStreet1 = 10
+    postStreet2 = 11
+    postTown = 12
+    postState = 13
+    postPostcode = 14
+    HomePhone = 15
+    WorkPhone = 16
+    Mobile = 17
+    Fax = 18
+    Email = 19
+    DOB = 20
+    Gender = 21
+    Skills = 22
+    EnquiryDate = 23
+    AppliedDate = 24
+    AcceptedDate = 25
+    DeregisteredDate = 26
+    Comment = 27
+    Status = 28
+    Referedfrom = 29
     ' fields from tblContactYouth
-    ySchoolYear5 = 30
-    yCommentPre5 = 31
-    yCommentPost5 = 32
+    ySchoolYear = 30
+    yCommentPre = 31
+    yCommentPost = 32
     ' fields from tblContactMentor
-    mEmployment5 = 33
-    mEducation5 = 34
-    mReferee15 = 35
-    mReferee25 = 36
-    mRefereesChecked5 = 37
-    mTrainingDone5 = 38
-    mPoliceCheckDone5 = 39
+    mEmployment = 33
+    mEducation = 34
+    mReferee1 = 35
+    mReferee2 = 36
+    mRefereesChecked = 37
+    mTrainingDone = 38
+    mPoliceCheckDone = 39
     'fields from tblContact
-    Privacy5 = 40
+    Privacy = 40
     ' extra fields
-    oldid5 = 41
-    TypeLiteral5 = 42
-    StatusLiteral5 = 43
-    Name5 = 44
+    oldid = 41
+    TypeLiteral = 42
+    StatusLiteral = 43
+    Name = 44
 End Enum
 
 
 ''' <summary>
-''' Only emptyset11 is set; the others count on from it, so DiaryEntriesIncRels11 is 4.
+''' Only emptyset is set; the others count on from it, so DiaryEntriesIncRels is 4.
 ''' </summary>
-Public Enum enumDiaryDSOptions11
+Public Enum enumDiaryDSOptions
     ' types of  diary datasets to generate
-    emptyset11 = 0
-    DiaryEntries11
-    LogEntries11
-    AllEntries11
-    DiaryEntriesIncRels11
+    emptyset = 0
+    DiaryEntries
+    LogEntries
+    AllEntries
+    DiaryEntriesIncRels
 End Enum
 
 ''' <summary>
-''' Numbered from 0: colIsLog10 is 10 and colChildID10 is 19.
+''' Numbered from 0: colIsLog is 10 and colChildID is 19.
 ''' </summary>
-Public Enum enumDiaryCols10
-    colID10
-    colDate10
-    colType10                   ' literal for user
-    colStatus10
-    colSubjectName10
-    colSubjectType10
-    colCategory10
-    colText10
-    colDollars10
-    colUserName10
-    colIsLog10                  ' hidden stuff
-    colLogDiaryID10
-    colLogDate10
-    colSubjectID10
-    colSubjectTypeID10
-    colStatusID10
-    colTypeID10
-    colCategoryID10
-    colParentID10
-    colChildID10
+Public Enum enumDiaryCols
+    colID
+    colDate
+    colType                   ' literal for user
+    colStatus
+    colSubjectName
+    colSubjectType
+    colCategory
+    colText
+    colDollars
+    colUserName
+    colIsLog                  ' hidden stuff
+    colLogDiaryID
+    colLogDate
+    colSubjectID
+    colSubjectTypeID
+    colStatusID
+    colTypeID
+    colCategoryID
+    colParentID
+    colChildID
 End Enum
 
 ''' <summary>
-''' Order differs from enumDiaryCols10 (Text12 is 4, colText10 is 7), so one must not index the
-''' other.
+''' Order differs from enumDiaryCols (Text is 4, colText is 7), so one must not index the other.
 ''' </summary>
-Public Enum enumDiaryGridCols12
-    ID12 = 0
-    Date12
-    Type12
-    Status12
-    Text12
-    SubjectName12
-    SubjectType12
-    Category12
-    UserName12
-    SubjectID12
-    SubjectTypeID12
-    StatusID12
-    TypeID12
-    CategoryID12
+Public Enum enumDiaryGridCols
+    ID = 0
+    [Date]
+    Type
+    Status
+    Text
+    SubjectName
+    SubjectType
+    Category
+    UserName
+    SubjectID
+    SubjectTypeID
+    StatusID
+    TypeID
+    CategoryID
 End Enum
 
-Public Enum enumDiaryCategories13
-    Any13 = 0
-    Contacts13
-    Rels13
-    Note13
+Public Enum enumDiaryCategories
+    Any = 0
+    Contacts
+    Rels
+    Note
 End Enum
 
 Public Enum enumDiaryRecType
     ' tblDiaryRecordType ---------------
-    InitialContact1 = 1
+    InitialContact = 1
 End Enum
 
 ' log categories and types written to cmlog.txt; 0 means none given
@@ -232,20 +230,20 @@ Public Enum LogType
     err = 1
 End Enum
 
-Public Enum enumDiaryStandardEntriesCols14
-    ID14 = 0
-    SubjectTypeID14
-    SubjectCategoryID14
-    RecordTypeID14
-    Text14
-    Days14
-    Repeat14
+Public Enum enumDiaryStandardEntriesCols
+    ID = 0
+    SubjectTypeID
+    SubjectCategoryID
+    RecordTypeID
+    Text
+    Days
+    Repeat
 End Enum
 
-Public Enum enumReportTypes6
-    List6 = 0
-    Details6
-    Relations6
-    Labels6
-    LabelsAll6
+Public Enum enumReportTypes
+    List = 0
+    Details
+    Relations
+    Labels
+    LabelsAll
 End Enum

@@ -43,7 +43,7 @@ Public Class frmDiary
 
             ' This first call creates mDS, mDSfilters and the filter lists. Later calls only
             ' refill the Diary table.
-            DataShow("", #1/1/1990#, #1/1/2090#, , , , , , enumDiaryDSOptions11.emptyset11)
+            DataShow("", #1/1/1990#, #1/1/2090#, , , , , , enumDiaryDSOptions.emptyset)
         Catch
             MsgBox("Error in DiaryForm.Load:" & vbCrLf & Err.Description & vbCrLf & Err.Source)
         Finally
@@ -237,7 +237,7 @@ Public Class frmDiary
 
 #Region "Show data"
 
-    Private Function DataShow(ByVal How As String, Optional ByVal dStart As Date = #1/1/1990#, Optional ByVal dEnd As Date = #1/1/2090#, Optional ByVal SubjectID As Integer = 0, Optional ByVal SubjectTypeID As Integer = 0, Optional ByVal StatusID As Integer = 0, Optional ByVal TypeID As Integer = 0, Optional ByVal CategoryID As Integer = 0, Optional ByVal Options As enumDiaryDSOptions11 = enumDiaryDSOptions11.DiaryEntries11) As Boolean
+    Private Function DataShow(ByVal How As String, Optional ByVal dStart As Date = #1/1/1990#, Optional ByVal dEnd As Date = #1/1/2090#, Optional ByVal SubjectID As Integer = 0, Optional ByVal SubjectTypeID As Integer = 0, Optional ByVal StatusID As Integer = 0, Optional ByVal TypeID As Integer = 0, Optional ByVal CategoryID As Integer = 0, Optional ByVal Options As enumDiaryDSOptions = enumDiaryDSOptions.DiaryEntries) As Boolean
         Dim bReturn As Boolean = False
         Dim oldCursor As Windows.Forms.Cursor = Windows.Forms.Cursor.Current
         Dim mDS2 As DataSet
@@ -465,7 +465,7 @@ Public Class frmDiary
 
         Dim ds As DataSet
         Dim bLoadingTmp As Boolean = Me.Loading
-        Dim iOptions As enumDiaryDSOptions11 = enumDiaryDSOptions11.DiaryEntries11
+        Dim iOptions As enumDiaryDSOptions = enumDiaryDSOptions.DiaryEntries
 
         Loading = True
 
@@ -478,7 +478,7 @@ Public Class frmDiary
             If How <> "Refresh" AndAlso Not DataSave() Then Return False
             If How = "ToDo" Then FilterSet(How, #1/1/1990#, #1/1/2090#, 0, 0, 0, 0, 0)
 
-            If Me.chkRels.Checked = True Then iOptions = enumDiaryDSOptions11.DiaryEntriesIncRels11
+            If Me.chkRels.Checked = True Then iOptions = enumDiaryDSOptions.DiaryEntriesIncRels
             ' A combo with no selection gives Nothing, which converts to 0 for these Integer
             ' parameters. That is the same value as the "ANY" rows and the parameter defaults.
             DataShow("", Me.dpFdateFirst.Value, dpFdateLast.Value, Me.cmbFname.SelectedValue, Me.cmbFtype.SelectedValue, Me.cmbFstatus.SelectedValue, Me.cmbFEntryType.SelectedValue, Me.cmbFcategory.SelectedValue, iOptions)
@@ -494,7 +494,7 @@ Public Class frmDiary
         End Try
     End Function
 
-    Public Function Filter(ByVal How As String, Optional ByVal dStart As Date = #1/1/1990#, Optional ByVal dEnd As Date = #1/1/2090#, Optional ByVal SubjectID As Integer = 0, Optional ByVal SubjectTypeID As Integer = 0, Optional ByVal StatusID As Integer = 0, Optional ByVal TypeID As Integer = 0, Optional ByVal CategoryID As Integer = 0, Optional ByVal Options As enumDiaryDSOptions11 = enumDiaryDSOptions11.DiaryEntries11)
+    Public Function Filter(ByVal How As String, Optional ByVal dStart As Date = #1/1/1990#, Optional ByVal dEnd As Date = #1/1/2090#, Optional ByVal SubjectID As Integer = 0, Optional ByVal SubjectTypeID As Integer = 0, Optional ByVal StatusID As Integer = 0, Optional ByVal TypeID As Integer = 0, Optional ByVal CategoryID As Integer = 0, Optional ByVal Options As enumDiaryDSOptions = enumDiaryDSOptions.DiaryEntries)
         ' When filter and show are passed
 
         Dim ds As DataSet
@@ -523,7 +523,7 @@ Public Class frmDiary
 #End Region
 
 #Region "Filters"
-    Private Function FilterSet(ByVal How As String, Optional ByVal dStart As Date = #1/1/1990#, Optional ByVal dEnd As Date = #1/1/2090#, Optional ByVal SubjectID As Integer = 0, Optional ByVal SubjectTypeID As Integer = 0, Optional ByVal StatusID As Integer = 0, Optional ByVal TypeID As Integer = 0, Optional ByVal CategoryID As Integer = 0, Optional ByVal Options As enumDiaryDSOptions11 = enumDiaryDSOptions11.DiaryEntries11) As Boolean
+    Private Function FilterSet(ByVal How As String, Optional ByVal dStart As Date = #1/1/1990#, Optional ByVal dEnd As Date = #1/1/2090#, Optional ByVal SubjectID As Integer = 0, Optional ByVal SubjectTypeID As Integer = 0, Optional ByVal StatusID As Integer = 0, Optional ByVal TypeID As Integer = 0, Optional ByVal CategoryID As Integer = 0, Optional ByVal Options As enumDiaryDSOptions = enumDiaryDSOptions.DiaryEntries) As Boolean
         Dim ds As DataSet
         Dim bLoadingTmp As Boolean = Me.Loading
         Loading = True
@@ -553,7 +553,7 @@ Public Class frmDiary
                 cmbSearch(Me.cmbFcategory, CategoryID)
                 Me.SubjectTypeShow(Me.cmbFcategory.SelectedValue, SubjectTypeID)
                 Me.SubjectNameShow(Me.cmbFcategory.SelectedValue, Me.cmbFtype.SelectedValue, SubjectID)
-                If Options = enumDiaryDSOptions11.DiaryEntriesIncRels11 Then
+                If Options = enumDiaryDSOptions.DiaryEntriesIncRels Then
                     Me.chkRels.Checked = True
                 Else
                     chkRels.Checked = False

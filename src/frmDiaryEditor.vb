@@ -198,7 +198,7 @@ Partial Public Class frmDiaryEditor
         Try
             Me.SuspendLayout()
             Dim swDate As Date = #1/1/1990# : Dim ewDate As Date = #1/1/2090#
-            Dim ds As DataSet : ds = gDiary.DSget(True, swDate, ewDate, 0, 0, 0, 0, 0, enumDiaryDSOptions11.emptyset11)
+            Dim ds As DataSet : ds = gDiary.DSget(True, swDate, ewDate, 0, 0, 0, 0, 0, enumDiaryDSOptions.emptyset)
             ' One DataSet serves all three lists. Each combo is bound to its own table (Mono's
             ' lists do not follow "table.column" members).
             cmbEntryType.DataSource = ds.Tables("tblDiaryRecordType") : cmbEntryType.DisplayMember = "Literal" : cmbEntryType.ValueMember = "ID"

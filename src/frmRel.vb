@@ -95,7 +95,7 @@ Public Class frmRel
         f.Show()
         ' Lists diary entries from 1/1/1990 up to 30 days after today for this relationship ID and
         ' type.
-        f.Filter("", #1/1/1990#, Today.AddDays(30), mRelID, mRelTypeID, 1, 0, 2, enumDiaryDSOptions11.DiaryEntries11)
+        f.Filter("", #1/1/1990#, Today.AddDays(30), mRelID, mRelTypeID, 1, 0, 2, enumDiaryDSOptions.DiaryEntries)
         f = Nothing
     End Sub
 #End Region
@@ -320,7 +320,7 @@ Public Class frmRel
                     fieldName = "Relationship"
                     If TypeOf (drow.Item(6)) Is DBNull Then
                         message1 &= "You must select a status. " & vbNewLine
-                    ElseIf drow.Item(6) < enumStatus4.Enquiry4 Or drow.Item(6) > enumStatus4.Rejected4 Then
+                    ElseIf drow.Item(6) < enumStatus.Enquiry Or drow.Item(6) > enumStatus.Rejected Then
                         message1 &= "Invalid Status. " & vbNewLine
                     End If
                     If TypeOf (drow.Item(1)) Is DBNull Then
@@ -340,14 +340,14 @@ Public Class frmRel
                     End If
 
                     ' Check the dates if the status is Closed or Current or Cancelled
-                    If drow.Item(6) >= enumStatus4.Current4 Then
+                    If drow.Item(6) >= enumStatus.Current Then
                         If TypeOf (drow.Item(4)) Is DBNull Then
                             message1 &= "You must enter a start date. " & vbNewLine
                         ElseIf drow.Item(4) < #1/1/1990# Or drow.Item(4) > #1/1/2100# Then
                             message1 &= "The start date is less than 1990 or greater than 2100. " & vbNewLine
                         End If
                     End If
-                    If drow.Item(6) >= enumStatus4.Finished4 Then
+                    If drow.Item(6) >= enumStatus.Finished Then
                         If TypeOf (drow.Item(5)) Is DBNull Then
                             message1 &= "You must enter an end date. " & vbNewLine
                         ElseIf drow.Item(5) < #1/1/1990# Or drow.Item(5) > #1/1/2100# Then

@@ -76,7 +76,7 @@ Public Class outputWord
     '»»»»»»»»»»»»»»»»»»»»»»»»»»»»»»»»»»
     '       Creates new Document in Word
     '»»»»»»»»»»»»»»»»»»»»»»»»»»»»»»»»»»
-    Public Function DocNew(ByVal ReportType As enumReportTypes6, ByVal NewFileName As String, ByVal orientation As Integer) As Object
+    Public Function DocNew(ByVal ReportType As enumReportTypes, ByVal NewFileName As String, ByVal orientation As Integer) As Object
 
         Dim NewDoc As Object
         Dim DocPath As String
@@ -90,7 +90,7 @@ Public Class outputWord
                 ' Labels use a blank document with zero margins. This lets the label table span
                 ' the full page: Labels sizes columns from PageWidth / 2 and rows from PageHeight
                 ' / 8.
-                Case enumReportTypes6.Labels6, enumReportTypes6.LabelsAll6
+                Case enumReportTypes.Labels, enumReportTypes.LabelsAll
                     'NO TEMPLATE REQUIRED
                     NewDoc = msWord.Documents.Add
 
@@ -159,7 +159,7 @@ Public Class outputWord
         Try
 
             ' Every contact row gets the same Heading text above its own table.
-            oDoc = Me.DocNew(ReportType:=enumReportTypes6.Details6, NewFileName:=NewFileName, orientation:=WdOrientation_wdOrientPortrait)
+            oDoc = Me.DocNew(ReportType:=enumReportTypes.Details, NewFileName:=NewFileName, orientation:=WdOrientation_wdOrientPortrait)
             ' Jumping to body leaves the function with its default result, False.
             If oDoc Is Nothing Then GoTo body
 
@@ -303,7 +303,7 @@ body:
 
         Try
 
-            oDoc = Me.DocNew(ReportType:=enumReportTypes6.Relations6, NewFileName:=NewFileName, orientation:=WdOrientation_wdOrientPortrait)
+            oDoc = Me.DocNew(ReportType:=enumReportTypes.Relations, NewFileName:=NewFileName, orientation:=WdOrientation_wdOrientPortrait)
             If oDoc Is Nothing Then GoTo body
 
             ' One extra row holds the column-name headings.
@@ -387,7 +387,7 @@ body:
 
         Try
 
-            oDoc = Me.DocNew(ReportType:=enumReportTypes6.List6, NewFileName:=NewFileName, orientation:=WdOrientation_wdOrientPortrait)
+            oDoc = Me.DocNew(ReportType:=enumReportTypes.List, NewFileName:=NewFileName, orientation:=WdOrientation_wdOrientPortrait)
             If oDoc Is Nothing Then GoTo body
 
             ' DefaultView.Count counts only rows passing the current RowFilter, so the table
@@ -582,8 +582,8 @@ body:
             If dataOK Then
 
 
-                ' The List6 type only selects the portrait-template branch of DocNew.
-                oDoc = Me.DocNew(ReportType:=enumReportTypes6.List6, NewFileName:=NewFileName, orientation:=WdOrientation_wdOrientPortrait)
+                ' The List type only selects the portrait-template branch of DocNew.
+                oDoc = Me.DocNew(ReportType:=enumReportTypes.List, NewFileName:=NewFileName, orientation:=WdOrientation_wdOrientPortrait)
                 If oDoc Is Nothing Then GoTo body
 
                 'First add contacts TOTAL CURRENTLY
@@ -822,7 +822,7 @@ body:
 
     End Function
 
-    Public Function Labels(ByVal type As enumReportTypes6, ByVal dt As DataTable, ByVal NewFileName As String) As Boolean
+    Public Function Labels(ByVal type As enumReportTypes, ByVal dt As DataTable, ByVal NewFileName As String) As Boolean
 
         Dim oDoc As Object
         Dim i As Integer
@@ -833,14 +833,14 @@ body:
 
         Try
 
-            oDoc = Me.DocNew(ReportType:=enumReportTypes6.Labels6, NewFileName:=NewFileName, orientation:=WdOrientation_wdOrientPortrait)
+            oDoc = Me.DocNew(ReportType:=enumReportTypes.Labels, NewFileName:=NewFileName, orientation:=WdOrientation_wdOrientPortrait)
             If oDoc Is Nothing Then GoTo body
 
             '---------------------------------------------------
             ' IF JUST INIDVS WITH NO EMAIL ADD THAT TO THE FILTER
             '---------------------------------------------------
 
-            If type = enumReportTypes6.Labels6 Then
+            If type = enumReportTypes.Labels Then
                 If dt.DefaultView.RowFilter <> "" Then
                     dt.DefaultView.RowFilter = dt.DefaultView.RowFilter & " AND ISNULL(Email,'')=''"
                 Else

@@ -24,7 +24,7 @@ PRAGMA user_version = 1;
 -- Lookup tables (ID first, Literal second: the forms put an "ANY" row with ID 0 at the top)
 ------------------------------------------------------------------------------------------------
 
--- enumContactTypes2. Type 0 lists every type; 100 and up open the organisation form.
+-- enumContactTypes. Type 0 lists every type; 100 and up open the organisation form.
 CREATE TABLE tblContactTypes (
     ID      INTEGER PRIMARY KEY,
     Literal TEXT NOT NULL
@@ -42,7 +42,7 @@ INSERT INTO tblContactTypes (ID, Literal) VALUES
     (108, 'Business'),
     (110, 'Event');
 
--- enumStatus4, used by contacts and relationships. Lists ask "every status up to N".
+-- enumStatus, used by contacts and relationships. Lists ask "every status up to N".
 CREATE TABLE tblStatus (
     ID      INTEGER PRIMARY KEY,
     Literal TEXT NOT NULL
@@ -103,7 +103,7 @@ INSERT INTO tblDiaryRecordType (ID, Literal) VALUES
     (91, 'Record Changed'),
     (99, 'Other');
 
--- enumDiaryCategories13: what the entry's SubjectID points at.
+-- enumDiaryCategories: what the entry's SubjectID points at.
 CREATE TABLE tblDiaryRecordCategory (
     ID      INTEGER PRIMARY KEY,
     Literal TEXT NOT NULL
@@ -127,7 +127,7 @@ INSERT INTO tblNumbers (N)
 -- Data tables
 ------------------------------------------------------------------------------------------------
 
--- Contacts of every type in one table. Columns 0 to 41 in the order of enumContactCols5.
+-- Contacts of every type in one table. Columns 0 to 41 in the order of enumContactCols.
 -- Yes/No fields are integers: the mentor checks are kept as -1 (Jet's True) and Privacy as 1,
 -- see qryContactInsert.
 CREATE TABLE tblContacts (
@@ -259,7 +259,7 @@ CREATE TABLE MSysQueries (
 -- Contacts ------------------------------------------------------------------------------------
 
 -- (pStart, pEnd, pObjectID, pObjectTypeID, pStatusID): exactly the contact pObjectID (0 and -1
--- give no row), whatever the dates, type and status. Columns of enumContactCols5.
+-- give no row), whatever the dates, type and status. Columns of enumContactCols.
 INSERT INTO MSysQueries (Name, SQL) VALUES ('qryContactsGet', '
 SELECT c.ID, c.Type, c.FirstName, c.OtherNames, c.LastName,
        c.Street1, c.Street2, c.Town, c.State, c.Postcode,
@@ -327,7 +327,7 @@ INSERT INTO MSysQueries (Name, SQL) VALUES ('qryContactDelete', '
 DELETE FROM tblContacts WHERE ID = ?1
 ');
 
--- (pStart, pEnd, pTypeID, pStatusID): columns of enumContactsListCols8. Type 0 is any type;
+-- (pStart, pEnd, pTypeID, pStatusID): columns of enumContactsListCols. Type 0 is any type;
 -- status 0 any status, another value every status up to it. The dates do not filter contacts.
 -- Columns 5 to 9 (the postal address, joined with + by the labels) are never null. Age is in
 -- whole years from DOB (null without DOB). Columns 18 to 29 count the contact's relationships of
@@ -377,7 +377,7 @@ ORDER BY c.FullName COLLATE NOCASE, c.ID
 -- Relationships -------------------------------------------------------------------------------
 
 -- (pStart, pEnd, pObjectID, pObjectTypeID, pStatusID): exactly the relationship pObjectID (0 and
--- -1 give no row). Columns of enumRelCols7.
+-- -1 give no row). Columns of enumRelCols.
 INSERT INTO MSysQueries (Name, SQL) VALUES ('qryRelsGet', '
 SELECT r.ID, r.Type, r.IDparent, r.IDchild, r.StartDate, r.EndDate, r.Status, r.Comment,
        IFNULL(p.FullName, '''') AS ParentName,
@@ -455,9 +455,9 @@ ORDER BY r.Type, o.FullName COLLATE NOCASE, r.ID
 -- Diary ---------------------------------------------------------------------------------------
 
 -- (pStart, pEnd, pSubjectID, pSubjectTypeID, pStatusID, pRecordTypeID, pCategoryID, pOptions):
--- columns of enumDiaryCols10, named as frmDiary's grid and Diary's insert/update SourceColumns
+-- columns of enumDiaryCols, named as frmDiary's grid and Diary's insert/update SourceColumns
 -- read them. Entries dated within pStart .. pEnd (whole days); subject, subject type, status,
--- type and category filter when not 0. pOptions (enumDiaryDSOptions11): 0 no row, 1 diary
+-- type and category filter when not 0. pOptions (enumDiaryDSOptions): 0 no row, 1 diary
 -- entries: all but the logs of diary entries (LogDiaryID set), so the logged changes of contacts
 -- and relationships (status "No Action") show in the diary window with the entries, 2 log
 -- entries (isLog set), 3 all, 4 diary entries including, for a contact subject,
@@ -521,7 +521,7 @@ WHERE ((?8 IN (1, 4) AND IFNULL(d.LogDiaryID, 0) = 0)
 ORDER BY d.[Date], d.ID
 ');
 
--- (pSubjectTypeID, pSubjectCategoryID): columns of enumDiaryStandardEntriesCols14.
+-- (pSubjectTypeID, pSubjectCategoryID): columns of enumDiaryStandardEntriesCols.
 INSERT INTO MSysQueries (Name, SQL) VALUES ('qryDiaryStandardEntriesGet', '
 SELECT ID, SubjectTypeID, SubjectCategoryID, RecordTypeID, [Text], Days, [Repeat]
 FROM tblDiaryStandardEntries

@@ -12,14 +12,14 @@ Public Class DataTests
     <Fact>
     Public Sub ContactSaveListsTheNewContactWithItsStandardEntriesAndLogsEveryChange()
         Loaded()
-        Dim id As Integer = ContactNew(enumContactTypes2.Mentee2, "Smith", "Jane")
-        Dim list As DataTable = gContact.DatasetListGet(False, #1/1/1990#, #1/1/2090#, enumContactTypes2.Mentee2, 0).Tables("ContactsList")
+        Dim id As Integer = ContactNew(enumContactTypes.Mentee, "Smith", "Jane")
+        Dim list As DataTable = gContact.DatasetListGet(False, #1/1/1990#, #1/1/2090#, enumContactTypes.Mentee, 0).Tables("ContactsList")
         Assert.Equal("Smith, Jane", list.Rows.Find(id)("Name"))
         Assert.Equal("Enquiry", list.Rows.Find(id)("StatusLiteral"))
 
         ' StandardEntriesAdd: a mentee without DOB gets the "get birthday" reminder today and the
         ' one-off follow-up 14 days on.
-        Dim entries As DataTable = gDiary.DSget(False, #1/1/1990#, #1/1/2090#, id, 0, 0, 0, 0, enumDiaryDSOptions11.DiaryEntries11).Tables("Diary")
+        Dim entries As DataTable = gDiary.DSget(False, #1/1/1990#, #1/1/2090#, id, 0, 0, 0, 0, enumDiaryDSOptions.DiaryEntries).Tables("Diary")
         Assert.Equal(2, entries.Rows.Count)
         Assert.StartsWith("get birthday", entries.Rows(0)("Text"))
         Assert.Equal(Today, entries.Rows(0)("Date"))
@@ -28,19 +28,19 @@ Public Class DataTests
         Assert.Equal("Smith, Jane", entries.Rows(1)("SubjectName"))
 
         ' ChangesLog: the added row is logged with every column.
-        Dim logs As DataTable = gDiary.DSget(False, #1/1/1990#, #1/1/2090#, 0, 0, 0, 91, 0, enumDiaryDSOptions11.LogEntries11).Tables("Diary")
+        Dim logs As DataTable = gDiary.DSget(False, #1/1/1990#, #1/1/2090#, 0, 0, 0, 91, 0, enumDiaryDSOptions.LogEntries).Tables("Diary")
         Assert.StartsWith("Added" & Environment.NewLine, logs.Rows.Cast(Of DataRow).Single()("Text"))
         Assert.Contains("LastName=Smith" & Environment.NewLine, logs.Rows(0)("Text"))
 
         ' An edit logs the new and the original value, under the contact's ID.
-        Dim ds As DataSet = gContact.DatasetGet(True, #1/1/1990#, #1/1/2090#, id, enumContactTypes2.Mentee2, 0)
+        Dim ds As DataSet = gContact.DatasetGet(True, #1/1/1990#, #1/1/2090#, id, enumContactTypes.Mentee, 0)
         ds.Tables("Contacts").Rows(0)("LastName") = "Jones"
         Assert.True(gContact.DatasetSave(ds.GetChanges))
         Assert.Equal("Jones", Sql("SELECT LastName FROM tblContacts WHERE ID = " & id & ";"))
-        logs = gDiary.DSget(False, #1/1/1990#, #1/1/2090#, id, 0, 0, 0, 0, enumDiaryDSOptions11.LogEntries11).Tables("Diary")
+        logs = gDiary.DSget(False, #1/1/1990#, #1/1/2090#, id, 0, 0, 0, 0, enumDiaryDSOptions.LogEntries).Tables("Diary")
         Assert.Contains("LastName=Jones" & Environment.NewLine & "     original=Smith", logs.Rows.Cast(Of DataRow).Single()("Text"))
         ' The diary window's entries (option 1) show the logged change with the standard entries.
-        entries = gDiary.DSget(False, #1/1/1990#, #1/1/2090#, id, 0, 0, 0, 0, enumDiaryDSOptions11.DiaryEntries11).Tables("Diary")
+        entries = gDiary.DSget(False, #1/1/1990#, #1/1/2090#, id, 0, 0, 0, 0, enumDiaryDSOptions.DiaryEntries).Tables("Diary")
         Assert.Equal({"Birthday", "Record Changed", "Follow Up"}, entries.Rows.Cast(Of DataRow).Select(Function(e) e("EntryType")))
         Assert.Equal("", LogText())
         Assert.Empty(Shown)
@@ -49,8 +49,8 @@ Public Class DataTests
     <Fact>
     Public Sub RelationshipSaveStoresAndLogsANewOneAndRefusesItsDuplicate()
         Loaded()
-        Dim mentor As Integer = ContactNew(enumContactTypes2.Mentor2, "Brown", "Bob")
-        Dim mentee As Integer = ContactNew(enumContactTypes2.Mentee2, "Smith", "Jane")
+        Dim mentor As Integer = ContactNew(enumContactTypes.Mentor, "Brown", "Bob")
+        Dim mentee As Integer = ContactNew(enumContactTypes.Mentee, "Smith", "Jane")
         For i As Integer = 1 To 2
             ' As frmRel.RelShowNew and RelsSave: a 12-value row, type 1, status 10.
             Dim ds As DataSet = gRel.DatasetGet(True, #1/1/1990#, #1/1/2090#, 0, 0, 0)
@@ -61,9 +61,9 @@ Public Class DataTests
         Next
         Assert.Equal("1|" & mentor & "|" & mentee & "|2025-06-01 00:00:00|10", Sql("SELECT Type, IDparent, IDchild, StartDate, Status FROM tblRelationships;"))
         Dim ext As DataRow = gRel.DatasetListExtGet(False, #1/1/1990#, #1/1/2090#, mentor, 0, 0).Tables(0).Rows.Cast(Of DataRow).Single()
-        Assert.Equal({CInt(enumContactTypes2.Mentee2), mentee, "Smith, Jane", "Mentee", "Pending"}, {ext("Type"), ext("IDcontact"), ext("FullName"), ext("Relationship"), ext("Status")})
+        Assert.Equal({CInt(enumContactTypes.Mentee), mentee, "Smith, Jane", "Mentee", "Pending"}, {ext("Type"), ext("IDcontact"), ext("FullName"), ext("Relationship"), ext("Status")})
         ' The first is logged (category 2, Rels); the duplicate is reported and logged as such.
-        Assert.StartsWith("Added", gDiary.DSget(False, #1/1/1990#, #1/1/2090#, 0, 0, 0, 0, 2, enumDiaryDSOptions11.LogEntries11).Tables(0).Rows.Cast(Of DataRow).Single()("Text"))
+        Assert.StartsWith("Added", gDiary.DSget(False, #1/1/1990#, #1/1/2090#, 0, 0, 0, 0, 2, enumDiaryDSOptions.LogEntries).Tables(0).Rows.Cast(Of DataRow).Single()("Text"))
         Assert.StartsWith("This has the same parent, child and type as an existing relationship:", Shown.Single())
         Assert.Contains("<text>This has the same parent, child and type as an existing relationship:</text>", LogText())
     End Sub
@@ -71,34 +71,34 @@ Public Class DataTests
     <Fact>
     Public Sub DiaryGetsByOptionsAndSavesAnEditAndADeletion()
         Loaded()
-        Dim mentor As Integer = ContactNew(enumContactTypes2.Mentor2, "Brown", "Bob")
-        Dim mentee As Integer = ContactNew(enumContactTypes2.Mentee2, "Smith", "Jane")
+        Dim mentor As Integer = ContactNew(enumContactTypes.Mentor, "Brown", "Bob")
+        Dim mentee As Integer = ContactNew(enumContactTypes.Mentee, "Smith", "Jane")
         Sql("INSERT INTO tblRelationships (Type, IDparent, IDchild, Status) VALUES (1, " & mentor & ", " & mentee & ", 20);")
         ' A new entry about the relationship, as the diary grid's new row.
-        Dim ds As DataSet = gDiary.DSget(True, #1/1/1990#, #1/1/2090#, mentee, 0, 0, 0, 0, enumDiaryDSOptions11.DiaryEntries11)
+        Dim ds As DataSet = gDiary.DSget(True, #1/1/1990#, #1/1/2090#, mentee, 0, 0, 0, 0, enumDiaryDSOptions.DiaryEntries)
         Dim r As DataRow = ds.Tables("Diary").NewRow
         r("Text") = "First meeting" : r("Date") = #7/1/2025# : r("SubjectID") = CInt(Sql("SELECT ID FROM tblRelationships;"))
         r("SubjectTypeID") = 1 : r("CategoryID") = 2 : r("TypeID") = 3
         ds.Tables("Diary").Rows.Add(r)
         Assert.True(gDiary.DSsave(ds.GetChanges))
 
-        Dim count = Function(o As enumDiaryDSOptions11, s As Integer) gDiary.DSget(False, #1/1/1990#, #1/1/2090#, s, 0, 0, 0, 0, o).Tables("Diary").Rows.Count
-        Assert.Equal({0, 2, 3, 2, 3}, {count(enumDiaryDSOptions11.emptyset11, 0), count(enumDiaryDSOptions11.DiaryEntries11, mentee),
-                     count(enumDiaryDSOptions11.LogEntries11, 0), count(enumDiaryDSOptions11.AllEntries11, mentee), count(enumDiaryDSOptions11.DiaryEntriesIncRels11, mentee)})
+        Dim count = Function(o As enumDiaryDSOptions, s As Integer) gDiary.DSget(False, #1/1/1990#, #1/1/2090#, s, 0, 0, 0, 0, o).Tables("Diary").Rows.Count
+        Assert.Equal({0, 2, 3, 2, 3}, {count(enumDiaryDSOptions.emptyset, 0), count(enumDiaryDSOptions.DiaryEntries, mentee),
+                     count(enumDiaryDSOptions.LogEntries, 0), count(enumDiaryDSOptions.AllEntries, mentee), count(enumDiaryDSOptions.DiaryEntriesIncRels, mentee)})
         Assert.Equal("Brown, Bob - Smith, Jane", gDiary.DSget(False, #7/1/2025#, #7/1/2025#, 0, 0, 0, 0, 2).Tables("Diary").Rows(0)("SubjectName"))
 
         ' An edit and a deletion, as frmDiary.DataSave after the editor's OK and Delete.
-        ds = gDiary.DSget(True, #1/1/1990#, #1/1/2090#, mentee, 0, 0, 0, 0, enumDiaryDSOptions11.DiaryEntries11)
+        ds = gDiary.DSget(True, #1/1/1990#, #1/1/2090#, mentee, 0, 0, 0, 0, enumDiaryDSOptions.DiaryEntries)
         Dim edited As Integer = ds.Tables("Diary").Rows(0)("ID"), deleted As Integer = ds.Tables("Diary").Rows(1)("ID")
         ds.Tables("Diary").Rows(0)("Text") = "Asked for the birth date" : ds.Tables("Diary").Rows(0)("StatusID") = 2
         ds.Tables("Diary").Rows(1).Delete()
         Assert.True(gDiary.DSsave(ds.GetChanges))
         Assert.Equal("Asked for the birth date|2", Sql("SELECT Text, StatusID FROM tblDiary WHERE ID = " & edited & ";"))
         Assert.Equal("0", Sql("SELECT COUNT(*) FROM tblDiary WHERE ID = " & deleted & ";"))
-        Dim logs As DataTable = gDiary.DSget(False, #1/1/1990#, #1/1/2090#, mentee, 0, 0, 0, 0, enumDiaryDSOptions11.LogEntries11).Tables("Diary")
+        Dim logs As DataTable = gDiary.DSget(False, #1/1/1990#, #1/1/2090#, mentee, 0, 0, 0, 0, enumDiaryDSOptions.LogEntries).Tables("Diary")
         Assert.Equal({"Modified", "Deleted"}, logs.Rows.Cast(Of DataRow).Select(Function(l) l("Text").ToString.Split(Environment.NewLine)(0)))
         Assert.Equal({edited, deleted}, logs.Rows.Cast(Of DataRow).Select(Function(l) CInt(l("LogDiaryID"))))
-        Assert.Equal(1, count(enumDiaryDSOptions11.DiaryEntries11, mentee))
+        Assert.Equal(1, count(enumDiaryDSOptions.DiaryEntries, mentee))
 
         ' A new entry saved, then edited and saved again in the same DataSet (accepted as
         ' frmDiary.DataSave does): it is found under the ID the database gave it, which its

@@ -26,7 +26,7 @@ Public Class ReportTests
                                        ByVal town As String, ByVal enquiry As Date) As Integer
         Dim ds As DataSet = gContact.DatasetGet(True, #1/1/1990#, #1/1/2090#, 0, type, 0)
         Dim paras(43) As Object
-        paras(0) = -1 : paras(1) = type : paras(28) = enumStatus4.Enquiry4
+        paras(0) = -1 : paras(1) = type : paras(28) = enumStatus.Enquiry
         paras(37) = 0 : paras(38) = 0 : paras(39) = 0 : paras(40) = 0 : paras(21) = "M"
         With ds.Tables("Contacts")
             .Rows.Add(paras)
@@ -63,12 +63,12 @@ Public Class ReportTests
 
     <Fact>
     Public Sub ListHoldsTheFilteredContactsWithTheirCounts()
-        Dim jones As Integer = ContactNew(enumContactTypes2.Mentor2, "Jones", "Bob", "", "Shelbyville", Today)
-        ContactNew(enumContactTypes2.Mentor2, "Moss", "Dan", "", "Ogdenville", Today)
-        ContactNew(enumContactTypes2.Mentor2, "Smith", "Anna", "anna@example.org", "Springfield", Today)
-        RelNew(jones, ContactNew(enumContactTypes2.Mentee2, "Brown", "Cathy", "", "Ogdenville", Today), Today)
+        Dim jones As Integer = ContactNew(enumContactTypes.Mentor, "Jones", "Bob", "", "Shelbyville", Today)
+        ContactNew(enumContactTypes.Mentor, "Moss", "Dan", "", "Ogdenville", Today)
+        ContactNew(enumContactTypes.Mentor, "Smith", "Anna", "anna@example.org", "Springfield", Today)
+        RelNew(jones, ContactNew(enumContactTypes.Mentee, "Brown", "Cathy", "", "Ogdenville", Today), Today)
 
-        ContactsForm(enumContactTypes2.Mentor2, jones, "LastName LIKE '*o*'").mnuPlist.PerformClick()
+        ContactsForm(enumContactTypes.Mentor, jones, "LastName LIKE '*o*'").mnuPlist.PerformClick()
         Dim doc As String() = Report("MentorList")
         Assert.Equal({"Mentor list (Filtered)", "Name" & vbTab & "Type" & vbTab & "Status" & vbTab & "Town" & vbTab & "Mentees" & vbTab & "Mentors",
                       "Jones, Bob" & vbTab & "Mentor" & vbTab & "Enquiry" & vbTab & "Shelbyville" & vbTab & "1" & vbTab,
@@ -79,13 +79,13 @@ Public Class ReportTests
 
     <Fact>
     Public Sub DetailsHoldEachColumnOfTheContactAndItsRelatedContacts()
-        Dim jones As Integer = ContactNew(enumContactTypes2.Mentor2, "Jones", "Bob", "bob@example.org", "Shelbyville", Today)
-        RelNew(jones, ContactNew(enumContactTypes2.Mentee2, "Brown", "Cathy", "", "Ogdenville", Today), Today)
+        Dim jones As Integer = ContactNew(enumContactTypes.Mentor, "Jones", "Bob", "bob@example.org", "Shelbyville", Today)
+        RelNew(jones, ContactNew(enumContactTypes.Mentee, "Brown", "Cathy", "", "Ogdenville", Today), Today)
 
-        ContactsForm(enumContactTypes2.Mentor2, jones).mnuPdetails.PerformClick()
+        ContactsForm(enumContactTypes.Mentor, jones).mnuPdetails.PerformClick()
         Dim doc As String() = Report("Mentor" & jones)
         Assert.Equal("Mentor: Jones, Bob, Enquiry", doc(2))
-        Dim contact As DataTable = gContact.DatasetGet(False, #1/1/1990#, #1/1/2090#, jones, enumContactTypes2.Mentor2, 0).Tables("Contacts")
+        Dim contact As DataTable = gContact.DatasetGet(False, #1/1/1990#, #1/1/2090#, jones, enumContactTypes.Mentor, 0).Tables("Contacts")
         For Each c As DataColumn In contact.Columns
             Assert.Contains(c.ColumnName & vbTab & contact.Rows(0)(c).ToString, doc)
         Next
@@ -95,10 +95,10 @@ Public Class ReportTests
 
     <Fact>
     Public Sub LabelsHoldEachPostalAddressAndTheNoEmailOnesLeaveOutContactsWithEmail()
-        Dim jones As Integer = ContactNew(enumContactTypes2.Mentor2, "Jones", "Bob", "", "Shelbyville", Today)
-        ContactNew(enumContactTypes2.Mentor2, "Moss", "Dan", "", "Ogdenville", Today)
-        ContactNew(enumContactTypes2.Mentor2, "Smith", "Anna", "anna@example.org", "Springfield", Today)
-        Dim f As ContactForm = ContactsForm(enumContactTypes2.Mentor2, jones)
+        Dim jones As Integer = ContactNew(enumContactTypes.Mentor, "Jones", "Bob", "", "Shelbyville", Today)
+        ContactNew(enumContactTypes.Mentor, "Moss", "Dan", "", "Ogdenville", Today)
+        ContactNew(enumContactTypes.Mentor, "Smith", "Anna", "anna@example.org", "Springfield", Today)
+        Dim f As ContactForm = ContactsForm(enumContactTypes.Mentor, jones)
 
         f.mnuPlabelsAll.PerformClick()
         Dim doc As String() = Report("MentorLabels")
@@ -111,7 +111,7 @@ Public Class ReportTests
         Assert.DoesNotContain("   Smith, Anna", doc)
 
         ' On a filtered list the no-email condition is added to the filter.
-        ContactsForm(enumContactTypes2.Mentor2, jones, "LastName LIKE 'J*' OR LastName LIKE 'S*'").mnuPlabelsNoEmail.PerformClick()
+        ContactsForm(enumContactTypes.Mentor, jones, "LastName LIKE 'J*' OR LastName LIKE 'S*'").mnuPlabelsNoEmail.PerformClick()
         doc = Report("MentorLabels")
         Assert.Equal({"   Jones, Bob", "   1 Jones St", "   Shelbyville    VIC", "   3000" & vbTab, vbTab}, doc.Skip(2))
         Assert.Equal(3, Shown.Count)
@@ -119,12 +119,12 @@ Public Class ReportTests
 
     <Fact>
     Public Sub StatsCountTheContactsAndRelationshipsOfEachMonth()
-        Dim jones As Integer = ContactNew(enumContactTypes2.Mentor2, "Jones", "Bob", "", "Shelbyville", Today.AddMonths(-1))
-        ContactNew(enumContactTypes2.Mentor2, "Moss", "Dan", "", "Ogdenville", Today)
-        RelNew(jones, ContactNew(enumContactTypes2.Mentee2, "Brown", "Cathy", "", "Ogdenville", Today.AddMonths(-5)), Today)
+        Dim jones As Integer = ContactNew(enumContactTypes.Mentor, "Jones", "Bob", "", "Shelbyville", Today.AddMonths(-1))
+        ContactNew(enumContactTypes.Mentor, "Moss", "Dan", "", "Ogdenville", Today)
+        RelNew(jones, ContactNew(enumContactTypes.Mentee, "Brown", "Cathy", "", "Ogdenville", Today.AddMonths(-5)), Today)
         ' Jones accepted this month and current.
-        Dim ds As DataSet = gContact.DatasetGet(True, #1/1/1990#, #1/1/2090#, jones, enumContactTypes2.Mentor2, 0)
-        ds.Tables("Contacts").Rows(0)("AcceptedDate") = Today : ds.Tables("Contacts").Rows(0)("Status") = enumStatus4.Current4
+        Dim ds As DataSet = gContact.DatasetGet(True, #1/1/1990#, #1/1/2090#, jones, enumContactTypes.Mentor, 0)
+        ds.Tables("Contacts").Rows(0)("AcceptedDate") = Today : ds.Tables("Contacts").Rows(0)("Status") = enumStatus.Current
         Assert.True(gContact.DatasetSave(ds.GetChanges))
 
         main.mnuRstats.PerformClick()
@@ -156,13 +156,13 @@ Public Class ReportTests
 
     <Fact>
     Public Sub EmailToTheListCopiesTheValidAddressesAndSendDeliversAnAttachment()
-        Dim smith As Integer = ContactNew(enumContactTypes2.Mentor2, "Smith", "Anna", "anna@example.org", "Springfield", Today)
-        ContactNew(enumContactTypes2.Mentor2, "Smithers", "Ed", "", "Springfield", Today)
-        ContactNew(enumContactTypes2.Mentor2, "Smithson", "Carl", "carl@example.org", "Springfield", Today)
-        ContactNew(enumContactTypes2.Mentor2, "Smyth", "Fay", "@example.org", "Springfield", Today)
-        ContactNew(enumContactTypes2.Mentor2, "Jones", "Bob", "bob@example.org", "Shelbyville", Today)
+        Dim smith As Integer = ContactNew(enumContactTypes.Mentor, "Smith", "Anna", "anna@example.org", "Springfield", Today)
+        ContactNew(enumContactTypes.Mentor, "Smithers", "Ed", "", "Springfield", Today)
+        ContactNew(enumContactTypes.Mentor, "Smithson", "Carl", "carl@example.org", "Springfield", Today)
+        ContactNew(enumContactTypes.Mentor, "Smyth", "Fay", "@example.org", "Springfield", Today)
+        ContactNew(enumContactTypes.Mentor, "Jones", "Bob", "bob@example.org", "Shelbyville", Today)
 
-        ContactsForm(enumContactTypes2.Mentor2, smith, "LastName LIKE 'S*'").mnuElist.PerformClick()
+        ContactsForm(enumContactTypes.Mentor, smith, "LastName LIKE 'S*'").mnuElist.PerformClick()
         Dim f As frmEmail = main.MdiChildren.OfType(Of frmEmail).Single()
         Assert.Equal({"Selected Contacts", "anna@example.org;carl@example.org"}, {f.txtTo.Text, f.txtBCC.Text})
 

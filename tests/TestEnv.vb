@@ -38,7 +38,7 @@ Public Module TestEnv
     Public Function ContactNew(ByVal type As Integer, ByVal last As String, ByVal first As String) As Integer
         Dim ds As DataSet = gContact.DatasetGet(True, #1/1/1990#, #1/1/2090#, 0, type, 0)
         Dim paras(43) As Object
-        paras(0) = -1 : paras(1) = type : paras(28) = enumStatus4.Enquiry4
+        paras(0) = -1 : paras(1) = type : paras(28) = enumStatus.Enquiry
         paras(37) = 0 : paras(38) = 0 : paras(39) = 0 : paras(40) = 0 : paras(21) = "M"
         With ds.Tables("Contacts")
             .Rows.Add(paras)
