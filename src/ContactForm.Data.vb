@@ -286,7 +286,7 @@ Partial Public Class ContactForm
 
         Dim Curs As Cursor = Cursor.Current
         Dim dst As DataSet
-        Dim wasEditingWithReturnCodeAsTrue As Boolean = False
+        Dim ListChanged As Boolean = False
         Dim Save As Boolean = True
         Try
             RowCount = mDSlist.Tables("ContactsList").Rows.Count
@@ -320,7 +320,7 @@ Partial Public Class ContactForm
                         ' reloaded after a good save (see Finally).
                         For Each dr In mDS.Tables(0).Rows
                             If dr.RowState = DataRowState.Added Or dr.RowState = DataRowState.Deleted Then
-                                wasEditingWithReturnCodeAsTrue = True
+                                ListChanged = True
                             End If
                         Next
 
@@ -362,7 +362,7 @@ Partial Public Class ContactForm
                 End If
             Else
                 ContactsSave = True
-                If wasEditingWithReturnCodeAsTrue Then
+                If ListChanged Then
                     ' Saving is still True here, so the ContactsSave call at the start of
                     ' ContactsShow returns at once.
                     ContactsShow(mType, mTypeName, 0, mFilter)

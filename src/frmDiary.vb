@@ -762,9 +762,9 @@ Public Class frmDiary
         Dim oDSsubjects As DataSet
         Dim oRow As DataRow
         Dim sTableName As String = ""
-        Static tlasTableName As String = ""
+        Static sLastTableName As String = ""
         Dim sDictionaryKey As String = ""
-        Static tlasDictionaryKey As String = ""
+        Static sLastDictionaryKey As String = ""
         Try
             ' Below 1 means "ANY" or no type, so no name list is offered.
             If SubjectTypeID < 1 Then
@@ -777,10 +777,10 @@ Public Class frmDiary
                 sDictionaryKey = SubjectTypeID.ToString
                 If CategoryID = 1 Then
                     sTableName = "ContactsList"
-                    ' The static tlasTableName and tlasDictionaryKey hold the table and subject
+                    ' The static sLastTableName and sLastDictionaryKey hold the table and subject
                     ' type last loaded. The list is fetched again only when one of them changes.
                     ' They are updated only after a successful load.
-                    If Me.cmbFname.DataSource Is Nothing Or sTableName <> tlasTableName Or tlasDictionaryKey <> sDictionaryKey Then
+                    If Me.cmbFname.DataSource Is Nothing Or sTableName <> sLastTableName Or sLastDictionaryKey <> sDictionaryKey Then
                         oDSsubjects = gContact.DatasetListGet(False, #1/1/1990#, #1/1/2090#, SubjectTypeID, 0)
 
                         oRow = oDSsubjects.Tables(sTableName).NewRow
@@ -791,7 +791,7 @@ Public Class frmDiary
                     End If
                 ElseIf CategoryID = 2 Then
                     sTableName = "RelsList"
-                    If Me.cmbFname.DataSource Is Nothing Or sTableName <> tlasTableName Or tlasDictionaryKey <> sDictionaryKey Then
+                    If Me.cmbFname.DataSource Is Nothing Or sTableName <> sLastTableName Or sLastDictionaryKey <> sDictionaryKey Then
 
                         oDSsubjects = gRel.DatasetListGet(False, #1/1/1990#, #1/1/2090#, SubjectTypeID, 0)
 
@@ -813,8 +813,8 @@ Public Class frmDiary
                 If Me.cmbFname.SelectedValue Is Nothing Then
                     Me.cmbFname.SelectedIndex = -1
                 End If
-                tlasTableName = sTableName
-                tlasDictionaryKey = sDictionaryKey
+                sLastTableName = sTableName
+                sLastDictionaryKey = sDictionaryKey
                 lblSubjectMsg.Visible = False
 
             Else

@@ -103,13 +103,13 @@ Partial Public Class frmDiaryEditor
     End Sub
 
     Private Sub dpEntryDate_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles dpEntryDate.ValueChanged
-        Static change5 As Boolean
-        change5 = True
+        Static DateChanging As Boolean
+        DateChanging = True
         ' This also fires when DataShow sets the date. DataShow's Finally resets mDirty
         ' afterwards.
         Try : mDate = sender.Value : lblDate.Text = sender.Value
         Catch Ex As Exception : mValid = False : msg("Error in date change", "dpEntryDate_ValueChanged", Ex)
-        Finally : mDirty = True : change5 = False
+        Finally : mDirty = True : DateChanging = False
         End Try
     End Sub
 #End Region
@@ -149,11 +149,11 @@ Partial Public Class frmDiaryEditor
     Private Sub cmbLookup_SelectedValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) _
             Handles cmbSubjectName.SelectedValueChanged, cmbSubjectCategory.SelectedValueChanged, cmbSubjectType.SelectedValueChanged, _
             cmbEntryStatus.SelectedValueChanged, cmbEntryType.SelectedValueChanged
-        Static change6 As Boolean
-        ' change6 blocks re-entry, because SubjectTypeShow and SubjectNameShow change combo
+        Static LookupChanging As Boolean
+        ' LookupChanging blocks re-entry, because SubjectTypeShow and SubjectNameShow change combo
         ' selections, which raise this event again.
-        If change6 Or Loading Then Exit Sub
-        change6 = True
+        If LookupChanging Or Loading Then Exit Sub
+        LookupChanging = True
         Dim cmb As ComboBox = sender
         Try
             Select Case cmb.Name
@@ -168,7 +168,7 @@ Partial Public Class frmDiaryEditor
                 Case "cmbEntryType"
             End Select
         Catch Ex As Exception : mValid = False : msg("Error in combo box value change", "cmbLookup_SelectedValueChanged", Ex)
-        Finally : mDirty = True : change6 = False
+        Finally : mDirty = True : LookupChanging = False
         End Try
     End Sub
 
@@ -189,10 +189,10 @@ Partial Public Class frmDiaryEditor
 #End Region
 #Region "Subs & Functions"
     Public Function LookupsFill() As Boolean
-        Static change8 As Boolean
+        Static LookupsFilled As Boolean
         ' A Static local in an instance method, so the lookups load once per form. It is set only
         ' after success, so a failed load is retried on the next DataShow.
-        If change8 Then Return True
+        If LookupsFilled Then Return True
         Dim SaveLoading As Boolean = Loading
         Loading = True
         Try
@@ -205,7 +205,7 @@ Partial Public Class frmDiaryEditor
             cmbEntryStatus.DataSource = ds.Tables("tblDiaryRecordStatus") : cmbEntryStatus.DisplayMember = "Literal" : cmbEntryStatus.ValueMember = "ID"
             cmbSubjectCategory.DataSource = ds.Tables("tblDiaryRecordCategory") : cmbSubjectCategory.DisplayMember = "Literal" : cmbSubjectCategory.ValueMember = "ID"
             Me.ResumeLayout()
-            change8 = True
+            LookupsFilled = True
             Return True
         Catch Ex As Exception : mValid = False : msg("Error in LookupsFill:", "LookupsFill", Ex)
         Finally : Loading = SaveLoading

@@ -118,10 +118,10 @@ Partial Public Class frmEmail
             mail.Body = sBody
             mail.Bcc = sAddressesToBCC
             If sAttachments <> "" Then
-                ' ChrW(59) is the semicolon, the same separator openFile_FileOk puts between
-                ' picked files, so each segment is taken as one file path.
-                Dim coma As Char = Microsoft.VisualBasic.ChrW(59), attachment As String
-                For Each attachment In sAttachments.Split(coma)
+                ' The semicolon is the separator openFile_FileOk puts between picked files, so each
+                ' segment is taken as one file path.
+                Dim semicolon As Char = ";"c, attachment As String
+                For Each attachment In sAttachments.Split(semicolon)
                     Dim sendFile As New System.Web.Mail.MailAttachment(attachment)
                     mail.Attachments.Add(sendFile)
                 Next
