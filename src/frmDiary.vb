@@ -36,7 +36,7 @@ Public Class frmDiary
         Loading = True
         Try
             Me.SuspendLayout()
-            Dim ttMain As Object = New ToolTip
+            Dim ttMain As New ToolTip
             ttMain.SetToolTip(Me.chkRels, "Include entries about the subject's relationships and contacts too.")
 
             GridInit()

@@ -41,7 +41,7 @@ Partial Public Class frmDiaryEditor
         Loading = True
         Try
             Me.SuspendLayout()
-            Dim MyToolTip As Object = New ToolTip() : MyToolTip.SetToolTip(btnOK, "Changes will not actually be saved until you click the 'Save' button on the main Diary form")
+            Dim MyToolTip As New ToolTip() : MyToolTip.SetToolTip(btnOK, "Changes will not actually be saved until you click the 'Save' button on the main Diary form")
             mValid = True : mEntryID = EntryID : mCategoryID = CategoryID : mDate = dDate : mText = Text : mSubjectID = SubjectID : mSubjectTypeID = SubjectTypeID : mStatusID = StatusID : mTypeID = TypeID
             LookupsFill()
             txt.Text = Text

@@ -48,7 +48,7 @@ Public Class frmOptions
             Dim oDoc As New Xml.XmlDocument
             ' Every tag below must already exist in the stored XML; a missing one makes Item(0)
             ' Nothing and the assignment throws into the Catch.
-            oDoc.LoadXml(CType(gXMLoptionsString, String))
+            oDoc.LoadXml(gXMLoptionsString)
             oDoc.GetElementsByTagName("preferredName").Item(0).InnerText = gPreferredName
             oDoc.GetElementsByTagName("emailFrom").Item(0).InnerText = gEmailFrom
             oDoc.GetElementsByTagName("emailServer").Item(0).InnerText = gEmailServer

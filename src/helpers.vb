@@ -36,7 +36,7 @@ Module helpers
     Public gEmailFrom As String = ""
     Public gURLhelp As String = ""
     Public gPostData As String = ""
-    Public gXMLoptionsString = ""
+    Public gXMLoptionsString As String = ""
     Public Const OPT_CONN_SOURCE As String = "connSource"
     Public Const OPT_CONN_OPTIONS As String = "connOptions"
     Public Const OPT_LOG As String = "logFile"
@@ -45,23 +45,8 @@ Module helpers
     Public Const OPT_EMAIL_FROM As String = "emailFrom"
     Public Const OPT_EMAIL_SERVER As String = "emailServer"
     Public Const OPT_OLD_HIDE As String = "oldContactsHide"
-    Public ReadOnly NaughtyChars() As Char = {CType("<", Char), _
-                                                CType(">", Char), _
-                                                CType("%", Char), _
-                                                CType(";", Char), _
-                                                CType(Chr(34), Char), _
-                                                CType("&", Char), _
-                                                CType("'", Char)}
-    Public ReadOnly Numbers() As Char = {CType("1", Char), _
-                                         CType("2", Char), _
-                                         CType("3", Char), _
-                                         CType("4", Char), _
-                                         CType("5", Char), _
-                                         CType("6", Char), _
-                                         CType("7", Char), _
-                                         CType("8", Char), _
-                                         CType("9", Char), _
-                                         CType("0", Char)}
+    Public ReadOnly NaughtyChars() As Char = {"<"c, ">"c, "%"c, ";"c, """"c, "&"c, "'"c}
+    Public ReadOnly Numbers() As Char = {"1"c, "2"c, "3"c, "4"c, "5"c, "6"c, "7"c, "8"c, "9"c, "0"c}
 
     Public Function UserGet() As String
         Dim UserName As String = Threading.Thread.CurrentPrincipal.Identity.Name
