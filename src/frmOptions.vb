@@ -49,13 +49,13 @@ Public Class frmOptions
             ' Every tag below must already exist in the stored XML; a missing one makes Item(0)
             ' Nothing and the assignment throws into the Catch.
             oDoc.LoadXml(gXMLoptionsString)
-            oDoc.GetElementsByTagName("preferredName").Item(0).InnerText = gPreferredName
-            oDoc.GetElementsByTagName("emailFrom").Item(0).InnerText = gEmailFrom
-            oDoc.GetElementsByTagName("emailServer").Item(0).InnerText = gEmailServer
-            oDoc.GetElementsByTagName("urlHelp").Item(0).InnerText = gURLhelp
-            oDoc.GetElementsByTagName("oldContactsHide").Item(0).InnerText = gNoOldContacts.ToString
-            oDoc.GetElementsByTagName("connSource").Item(0).InnerText = gConnSource
-            oDoc.GetElementsByTagName("connOptions").Item(0).InnerText = gConnOptions
+            oDoc.GetElementsByTagName(OPT_PREF_NAME).Item(0).InnerText = gPreferredName
+            oDoc.GetElementsByTagName(OPT_EMAIL_FROM).Item(0).InnerText = gEmailFrom
+            oDoc.GetElementsByTagName(OPT_EMAIL_SERVER).Item(0).InnerText = gEmailServer
+            oDoc.GetElementsByTagName(OPT_HELP).Item(0).InnerText = gURLhelp
+            oDoc.GetElementsByTagName(OPT_OLD_HIDE).Item(0).InnerText = gNoOldContacts.ToString
+            oDoc.GetElementsByTagName(OPT_CONN_SOURCE).Item(0).InnerText = gConnSource
+            oDoc.GetElementsByTagName(OPT_CONN_OPTIONS).Item(0).InnerText = gConnOptions
             gXMLoptionsString = oDoc.OuterXml
 
             OptionsWrite()
