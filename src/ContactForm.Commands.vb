@@ -290,9 +290,8 @@ Partial Public Class ContactForm
 				ds = mDS.Copy()
 				Dsrels = mDSlistRelsExt.Copy()
 
-				' Columns are read by position, giving "col42: col44, col43"; a change in the
-				' column order of mDS changes this heading.
-				sName = mDS.Tables(0).Rows(0)(42) + ": " + mDS.Tables(0).Rows(0)(44) + ", " + mDS.Tables(0).Rows(0)(43)
+				' The heading reads "type: name, status".
+				sName = mDS.Tables(0).Rows(0)(enumContactCols.TypeLiteral) + ": " + mDS.Tables(0).Rows(0)(enumContactCols.Name) + ", " + mDS.Tables(0).Rows(0)(enumContactCols.StatusLiteral)
 				sFileName = mTypeName & mID.ToString
 				w.Detail(ds.Tables(0), Dsrels.Tables(0), sName, sFileName)
 			End If
@@ -387,7 +386,7 @@ Partial Public Class ContactForm
 			Try
 				' If the field is missing or can't be read as a string, sEmail stays empty and the
 				' email form opens without an address.
-				sEmail = mDS.Tables(0).Rows(0)(19)
+				sEmail = mDS.Tables(0).Rows(0)(enumContactCols.Email)
 			Catch
 			End Try
 			sEmail = sEmail.ToString

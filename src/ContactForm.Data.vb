@@ -163,16 +163,16 @@ Partial Public Class ContactForm
             Cursor.Current = Cursors.WaitCursor
 
             ' A negative ID marks a row that is not yet stored.
-            paras(0) = -1 ' So that it can be saved
-            paras(1) = mType
+            paras(enumContactCols.ID) = -1 ' So that it can be saved
+            paras(enumContactCols.Type) = mType
             ' By the default the user can edit everthing, so
-            paras(28) = enumStatus.Enquiry ' status
+            paras(enumContactCols.Status) = enumStatus.Enquiry ' status
             ' And not referee files for new contacts
-            paras(37) = 0
-            paras(38) = 0
-            paras(39) = 0
-            paras(40) = 0
-            paras(21) = "M"
+            paras(enumContactCols.mRefereesChecked) = 0
+            paras(enumContactCols.mTrainingDone) = 0
+            paras(enumContactCols.mPoliceCheckDone) = 0
+            paras(enumContactCols.Privacy) = 0
+            paras(enumContactCols.Gender) = "M"
 
             ' Fill missing fields
             With mDS.Tables("Contacts")
@@ -411,16 +411,16 @@ Partial Public Class ContactForm
                     Next i
 
                     ' Check for empty fields
-                    If TypeOf r(4) Is DBNull Then
+                    If TypeOf r(enumContactCols.LastName) Is DBNull Then
                         msg += "You must enter a name." & vbCrLf
-                    ElseIf r(4) = "" Then
+                    ElseIf r(enumContactCols.LastName) = "" Then
                         msg += "You must enter a name." & vbCrLf
                     Else
-                        ParentDescription = r(4)
+                        ParentDescription = r(enumContactCols.LastName)
                     End If
                     ' Check email formatting
-                    If Not TypeOf r(19) Is DBNull Then
-                        email = r(19)
+                    If Not TypeOf r(enumContactCols.Email) Is DBNull Then
+                        email = r(enumContactCols.Email)
                         If email <> "" Then
                             ' The "@" must be present and must not be the first character. "a@b"
                             ' passes, "@b" fails.
@@ -429,54 +429,52 @@ Partial Public Class ContactForm
                             End If
                         End If
                     End If
-                    '23=InitialContactDate, 24=Applied, 25=Accepted, 26=Finished, 
-                    ' 28=Status, 1=TypeID, 37= Upload, 38= Nominate, 39= Letter
 
                     ' Check dates for empty and format
-                    If TypeOf r(23) Is DBNull Then
+                    If TypeOf r(enumContactCols.EnquiryDate) Is DBNull Then
                         msg += "You must enter an Initial Contact date for all contacts. " & vbCrLf
-                    ElseIf r(23) < #1/1/1990# Or r(23) > #1/1/2100# Then
+                    ElseIf r(enumContactCols.EnquiryDate) < #1/1/1990# Or r(enumContactCols.EnquiryDate) > #1/1/2100# Then
                         msg += "The Initial Contact date is less than 1990 or greater than 2100. " & vbCrLf
                     End If
                     ' Required dates build up with status. Pending and above need Applied, Current
                     ' and above also need Accepted, and Finished and above also need a Finished
                     ' date.
-                    If r(28) >= enumStatus.Pending Then
-                        If TypeOf r(24) Is DBNull Then
+                    If r(enumContactCols.Status) >= enumStatus.Pending Then
+                        If TypeOf r(enumContactCols.AppliedDate) Is DBNull Then
                             msg += "You must enter an Applied date. " & vbCrLf
-                        ElseIf r(24) < #1/1/1990# Or r(24) > #1/1/2100# Then
+                        ElseIf r(enumContactCols.AppliedDate) < #1/1/1990# Or r(enumContactCols.AppliedDate) > #1/1/2100# Then
                             msg += "The Applied date is less than 1990 or greater than 2100. " & vbCrLf
                         End If
                     End If
-                    If r(28) >= enumStatus.Current Then
-                        If TypeOf r(25) Is DBNull Then
+                    If r(enumContactCols.Status) >= enumStatus.Current Then
+                        If TypeOf r(enumContactCols.AcceptedDate) Is DBNull Then
                             msg += "You must enter an Accepted date. " & vbCrLf
-                        ElseIf r(25) < #1/1/1990# Or r(25) > #1/1/2100# Then
+                        ElseIf r(enumContactCols.AcceptedDate) < #1/1/1990# Or r(enumContactCols.AcceptedDate) > #1/1/2100# Then
                             msg += "The Accepted date is less than 1990 or greater than 2100. " & vbCrLf
                         End If
                     End If
-                    If r(28) >= enumStatus.Finished Then
-                        If TypeOf r(26) Is DBNull Then
+                    If r(enumContactCols.Status) >= enumStatus.Finished Then
+                        If TypeOf r(enumContactCols.DeregisteredDate) Is DBNull Then
                             msg += "You must enter an Finished date. " & vbCrLf
-                        ElseIf r(26) < #1/1/1990# Or r(26) > #1/1/2100# Then
+                        ElseIf r(enumContactCols.DeregisteredDate) < #1/1/1990# Or r(enumContactCols.DeregisteredDate) > #1/1/2100# Then
                             msg += "The Finished date is less than 1990 or greater than 2100. " & vbCrLf
                         End If
                     End If
                     ' Check status 
-                    If TypeOf r(28) Is DBNull Then
+                    If TypeOf r(enumContactCols.Status) Is DBNull Then
                         msg += "You must select a status. " & vbCrLf
-                    ElseIf r(28) < enumStatus.Enquiry Or r(28) > enumStatus.Rejected Then
+                    ElseIf r(enumContactCols.Status) < enumStatus.Enquiry Or r(enumContactCols.Status) > enumStatus.Rejected Then
                         msg += "Invalid Status. " & vbCrLf
                     End If
                     ' Check contact type
-                    If TypeOf r(1) Is DBNull Then
+                    If TypeOf r(enumContactCols.Type) Is DBNull Then
                         msg += "You must select a type for the contact. " & vbCrLf
-                    ElseIf r(1) < 1 Then
+                    ElseIf r(enumContactCols.Type) < 1 Then
                         msg += "Invalid contact type. " & vbCrLf
-                    ElseIf r(1) = enumContactTypes.Mentor Then
-                        If r(28) = enumStatus.Current Then
-                            ' A mentor set to Current needs columns 37, 38 and 39 all set.
-                            If Not (CBool(r(37)) And CBool(r(38)) And CBool(r(39))) Then
+                    ElseIf r(enumContactCols.Type) = enumContactTypes.Mentor Then
+                        If r(enumContactCols.Status) = enumStatus.Current Then
+                            ' A mentor set to Current needs the referee, training and police checks done.
+                            If Not (CBool(r(enumContactCols.mRefereesChecked)) And CBool(r(enumContactCols.mTrainingDone)) And CBool(r(enumContactCols.mPoliceCheckDone))) Then
                                 msg += "The referee checks etc have not been done. " & vbCrLf
                             End If
                         End If
