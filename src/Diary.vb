@@ -86,7 +86,7 @@ Public Class Diary
             ' be filled.
             Dim parentColumn As DataColumn = DS.Tables("tblDiaryRecordStatus").Columns(0)
             Dim childColumn As DataColumn = _
-                DS.Tables("Diary").Columns(15)
+                DS.Tables("Diary").Columns(enumDiaryCols.colStatusID)
             Dim relation As DataRelation
             ' The integer names become the strings "15", "16" and "17". Names must be unique in
             ' DS.Relations, so calling this twice on one DataSet throws at the first Add. Adding a
@@ -111,7 +111,7 @@ Public Class Diary
                 .PrimaryKey = New DataColumn() {DS.Tables("tblDiaryRecordCategory").Columns("ID")}
             End With
             parentColumn = DS.Tables("tblDiaryRecordCategory").Columns(0)
-            childColumn = DS.Tables("Diary").Columns(17)
+            childColumn = DS.Tables("Diary").Columns(enumDiaryCols.colCategoryID)
             relation = New DataRelation(17, parentColumn, childColumn)
             DS.Relations.Add(relation)
             Return True
@@ -158,27 +158,27 @@ Public Class Diary
             DS.Tables("Diary").Columns("ID").AutoIncrementStep = -1
             ' Column positions follow the qryDiary column order. ChangesLog and StandardEntriesAdd
             ' use the same positions, so reordering the query breaks all three.
-            DS.Tables("Diary").Columns(4).DefaultValue = ""
-            DS.Tables("Diary").Columns(13).DefaultValue = 0
-            DS.Tables("Diary").Columns(14).DefaultValue = 1
-            DS.Tables("Diary").Columns(15).DefaultValue = 1
-            DS.Tables("Diary").Columns(16).DefaultValue = 1
-            DS.Tables("Diary").Columns(17).DefaultValue = 1
-            DS.Tables("Diary").Columns(8).DefaultValue = 0D
-            DS.Tables("Diary").Columns(7).DefaultValue = ""
+            DS.Tables("Diary").Columns(enumDiaryCols.colSubjectName).DefaultValue = ""
+            DS.Tables("Diary").Columns(enumDiaryCols.colSubjectID).DefaultValue = 0
+            DS.Tables("Diary").Columns(enumDiaryCols.colSubjectTypeID).DefaultValue = 1
+            DS.Tables("Diary").Columns(enumDiaryCols.colStatusID).DefaultValue = 1
+            DS.Tables("Diary").Columns(enumDiaryCols.colTypeID).DefaultValue = 1
+            DS.Tables("Diary").Columns(enumDiaryCols.colCategoryID).DefaultValue = 1
+            DS.Tables("Diary").Columns(enumDiaryCols.colDollars).DefaultValue = 0D
+            DS.Tables("Diary").Columns(enumDiaryCols.colText).DefaultValue = ""
             ' Today() and gWinUser are read when DSget runs, not when a row is added. A DataSet
             ' kept past midnight still defaults new rows to the earlier date.
-            DS.Tables("Diary").Columns(1).DefaultValue = Today()
-            DS.Tables("Diary").Columns(9).DefaultValue = gWinUser
-            DS.Tables("Diary").Columns(10).DefaultValue = 0
-            DS.Tables("Diary").Columns(11).DefaultValue = 0
+            DS.Tables("Diary").Columns(enumDiaryCols.colDate).DefaultValue = Today()
+            DS.Tables("Diary").Columns(enumDiaryCols.colUserName).DefaultValue = gWinUser
+            DS.Tables("Diary").Columns(enumDiaryCols.colIsLog).DefaultValue = 0
+            DS.Tables("Diary").Columns(enumDiaryCols.colLogDiaryID).DefaultValue = 0
             ' LogDateTime #1/1/1980#, isLog 0 and LogDiaryID 0 are the defaults for ordinary
             ' entries. ChangesLog overwrites all three for log rows.
-            DS.Tables("Diary").Columns(12).DefaultValue = #1/1/1980#
-            DS.Tables("Diary").Columns(5).DefaultValue = "Mentor"    'SubjectType
-            DS.Tables("Diary").Columns(3).DefaultValue = "Not Done"    'RecordStatus
-            DS.Tables("Diary").Columns(2).DefaultValue = "Initial Contact"    'RecordType
-            DS.Tables("Diary").Columns(6).DefaultValue = "Contacts"    'RecordCategory
+            DS.Tables("Diary").Columns(enumDiaryCols.colLogDate).DefaultValue = #1/1/1980#
+            DS.Tables("Diary").Columns(enumDiaryCols.colSubjectType).DefaultValue = "Mentor"    'SubjectType
+            DS.Tables("Diary").Columns(enumDiaryCols.colStatus).DefaultValue = "Not Done"    'RecordStatus
+            DS.Tables("Diary").Columns(enumDiaryCols.colType).DefaultValue = "Initial Contact"    'RecordType
+            DS.Tables("Diary").Columns(enumDiaryCols.colCategory).DefaultValue = "Contacts"    'RecordCategory
             ' LookupsGet's result is ignored. If it fails, the DataSet is still returned, lacking
             ' some lookup tables or relations.
             If getLookupsToo Then LookupsGet(DS)
@@ -414,52 +414,52 @@ Public Class Diary
                         Case "Diary"
                             ' Rows that are themselves log entries (column 10 set) are skipped, so
                             ' saving log rows never writes logs of logs.
-                            If Not CBool(row(10)) Then
-                                .Item(1) = row(1)
-                                .item(13) = row(13)
-                                .Item(14) = row(14)
-                                .Item(16) = row(16)
-                                .Item(17) = row(17)
-                                .Item(15) = row(15)
-                                .Item(7) = current
-                                .Item(8) = row(8)
-                                .Item(9) = gWinUser
-                                .Item(10) = 1
+                            If Not CBool(row(enumDiaryCols.colIsLog)) Then
+                                .Item(enumDiaryCols.colDate) = row(enumDiaryCols.colDate)
+                                .item(enumDiaryCols.colSubjectID) = row(enumDiaryCols.colSubjectID)
+                                .Item(enumDiaryCols.colSubjectTypeID) = row(enumDiaryCols.colSubjectTypeID)
+                                .Item(enumDiaryCols.colTypeID) = row(enumDiaryCols.colTypeID)
+                                .Item(enumDiaryCols.colCategoryID) = row(enumDiaryCols.colCategoryID)
+                                .Item(enumDiaryCols.colStatusID) = row(enumDiaryCols.colStatusID)
+                                .Item(enumDiaryCols.colText) = current
+                                .Item(enumDiaryCols.colDollars) = row(enumDiaryCols.colDollars)
+                                .Item(enumDiaryCols.colUserName) = gWinUser
+                                .Item(enumDiaryCols.colIsLog) = 1
                                 ' LogDiaryID points back to the diary row whose change is being
                                 ' logged.
-                                .Item(11) = row(0)
-                                .Item(12) = Now
+                                .Item(enumDiaryCols.colLogDiaryID) = row(enumDiaryCols.colID)
+                                .Item(enumDiaryCols.colLogDate) = Now
                                 DSdiary.Tables(0).Rows.Add(rowDiary)
                             End If
                         Case "Rels"
-                            .Item(1) = Today
+                            .Item(enumDiaryCols.colDate) = Today
                             ' The logged table's first two columns are taken as the subject ID and
                             ' subject type ID.
-                            .item(13) = row(0)
-                            .Item(14) = row(1)
-                            .Item(16) = 91
-                            .Item(17) = 2
-                            .Item(15) = 3
-                            .Item(7) = current
-                            .Item(8) = 0D
-                            .Item(9) = gWinUser
-                            .Item(10) = 1
-                            .Item(11) = 0
-                            .Item(12) = Now
+                            .item(enumDiaryCols.colSubjectID) = row(0)
+                            .Item(enumDiaryCols.colSubjectTypeID) = row(1)
+                            .Item(enumDiaryCols.colTypeID) = 91
+                            .Item(enumDiaryCols.colCategoryID) = 2
+                            .Item(enumDiaryCols.colStatusID) = 3
+                            .Item(enumDiaryCols.colText) = current
+                            .Item(enumDiaryCols.colDollars) = 0D
+                            .Item(enumDiaryCols.colUserName) = gWinUser
+                            .Item(enumDiaryCols.colIsLog) = 1
+                            .Item(enumDiaryCols.colLogDiaryID) = 0
+                            .Item(enumDiaryCols.colLogDate) = Now
                             DSdiary.Tables(0).Rows.Add(rowDiary)
                         Case Else
-                            .Item(1) = Today
-                            .item(13) = row(0)
-                            .Item(14) = row(1)
-                            .Item(16) = 91
-                            .Item(17) = 1
-                            .Item(15) = 3
-                            .Item(7) = current
-                            .Item(8) = 0D
-                            .Item(9) = gWinUser
-                            .Item(10) = 1
-                            .Item(11) = 0
-                            .Item(12) = Now
+                            .Item(enumDiaryCols.colDate) = Today
+                            .item(enumDiaryCols.colSubjectID) = row(0)
+                            .Item(enumDiaryCols.colSubjectTypeID) = row(1)
+                            .Item(enumDiaryCols.colTypeID) = 91
+                            .Item(enumDiaryCols.colCategoryID) = 1
+                            .Item(enumDiaryCols.colStatusID) = 3
+                            .Item(enumDiaryCols.colText) = current
+                            .Item(enumDiaryCols.colDollars) = 0D
+                            .Item(enumDiaryCols.colUserName) = gWinUser
+                            .Item(enumDiaryCols.colIsLog) = 1
+                            .Item(enumDiaryCols.colLogDiaryID) = 0
+                            .Item(enumDiaryCols.colLogDate) = Now
                             DSdiary.Tables(0).Rows.Add(rowDiary)
                     End Select
 
@@ -548,7 +548,7 @@ Public Class Diary
                     With readerGET
                         Do While readerGET.Read()
                             'DOBstandardInt is type of entry: 0 means entire year from 1/1 thru 12/31, 1-999 is delta days from Start
-                            DOBstandardInt = CInt(.Item(3))
+                            DOBstandardInt = CInt(.Item(enumDiaryStandardEntriesCols.RecordTypeID))
                             ' Add dummy row to indicate DOB is needed in the Contact Page
                             If DOBstandardInt = 22 Then
                                 If dobValue <> #1/1/1900# Then
@@ -562,73 +562,73 @@ Public Class Diary
                                         dobValue = DateAdd("yyyy", 1, dobValue)
                                         If dobValue > dStart And dobValue < DateAdd("yyyy", 12, dStart) Then
                                             row = DSinsert.Tables(0).NewRow
-                                            row.Item(1) = dobValue
-                                            row.Item(13) = ID
-                                            row.Item(14) = SubjectTypeID
-                                            row.Item(16) = .Item(3)
-                                            row.Item(17) = SubjectCategoryID
-                                            row.Item(15) = enumDiaryRecType.InitialContact
-                                            row.Item(7) = .Item(4)
-                                            row.Item(8) = 0
-                                            row.Item(9) = gWinUser
-                                            row.Item(10) = 0
-                                            row.Item(11) = 0
-                                            row.Item(12) = Now
+                                            row.Item(enumDiaryCols.colDate) = dobValue
+                                            row.Item(enumDiaryCols.colSubjectID) = ID
+                                            row.Item(enumDiaryCols.colSubjectTypeID) = SubjectTypeID
+                                            row.Item(enumDiaryCols.colTypeID) = .Item(enumDiaryStandardEntriesCols.RecordTypeID)
+                                            row.Item(enumDiaryCols.colCategoryID) = SubjectCategoryID
+                                            row.Item(enumDiaryCols.colStatusID) = enumDiaryRecType.InitialContact
+                                            row.Item(enumDiaryCols.colText) = .Item(enumDiaryStandardEntriesCols.Text)
+                                            row.Item(enumDiaryCols.colDollars) = 0
+                                            row.Item(enumDiaryCols.colUserName) = gWinUser
+                                            row.Item(enumDiaryCols.colIsLog) = 0
+                                            row.Item(enumDiaryCols.colLogDiaryID) = 0
+                                            row.Item(enumDiaryCols.colLogDate) = Now
                                             DSinsert.Tables(0).Rows.Add(row)
                                         End If
                                     Next
                                 Else
                                     row = DSinsert.Tables(0).NewRow
-                                    row.Item(1) = dStart
-                                    row.Item(13) = ID
-                                    row.Item(14) = SubjectTypeID
-                                    row.Item(16) = .Item(3)
-                                    row.Item(17) = SubjectCategoryID
-                                    row.Item(15) = enumDiaryRecType.InitialContact
-                                    row.Item(7) = "get birthday - No birth date supplied for inserting " & _
+                                    row.Item(enumDiaryCols.colDate) = dStart
+                                    row.Item(enumDiaryCols.colSubjectID) = ID
+                                    row.Item(enumDiaryCols.colSubjectTypeID) = SubjectTypeID
+                                    row.Item(enumDiaryCols.colTypeID) = .Item(enumDiaryStandardEntriesCols.RecordTypeID)
+                                    row.Item(enumDiaryCols.colCategoryID) = SubjectCategoryID
+                                    row.Item(enumDiaryCols.colStatusID) = enumDiaryRecType.InitialContact
+                                    row.Item(enumDiaryCols.colText) = "get birthday - No birth date supplied for inserting " & _
                                         "periodic reminders into Diary - get a birth date and create Diary entries " & _
                                         "for next 10 years"
-                                    row.Item(8) = 0
-                                    row.Item(9) = gWinUser
-                                    row.Item(10) = 0
-                                    row.Item(11) = 0
-                                    row.Item(12) = Now
+                                    row.Item(enumDiaryCols.colDollars) = 0
+                                    row.Item(enumDiaryCols.colUserName) = gWinUser
+                                    row.Item(enumDiaryCols.colIsLog) = 0
+                                    row.Item(enumDiaryCols.colLogDiaryID) = 0
+                                    row.Item(enumDiaryCols.colLogDate) = Now
                                     DSinsert.Tables(0).Rows.Add(row)
                                 End If
-                            ElseIf CBool(.Item(6)) Then
-                                ' Always 21 entries spaced .Item(5) days apart, starting one
+                            ElseIf CBool(.Item(enumDiaryStandardEntriesCols.Repeat)) Then
+                                ' Always 21 entries spaced the entry's Days apart, starting one
                                 ' interval after dStart. Example: 30 gives days 30, 60, ... 630.
-                                For d1 = CInt(.Item(5)) To CInt(.Item(5) * 21) Step CInt(.Item(5))
+                                For d1 = CInt(.Item(enumDiaryStandardEntriesCols.Days)) To CInt(.Item(enumDiaryStandardEntriesCols.Days) * 21) Step CInt(.Item(enumDiaryStandardEntriesCols.Days))
                                     row = DSinsert.Tables(0).NewRow
-                                    row.Item(1) = dStart.AddDays(d1)
-                                    row.Item(13) = ID
-                                    row.Item(14) = SubjectTypeID
-                                    row.Item(16) = .Item(3)
-                                    row.Item(17) = SubjectCategoryID
-                                    row.Item(15) = enumDiaryRecType.InitialContact
-                                    row.Item(7) = .Item(4)
-                                    row.Item(8) = 0
-                                    row.Item(9) = gWinUser
-                                    row.Item(10) = 0
-                                    row.Item(11) = 0
-                                    row.Item(12) = Now
+                                    row.Item(enumDiaryCols.colDate) = dStart.AddDays(d1)
+                                    row.Item(enumDiaryCols.colSubjectID) = ID
+                                    row.Item(enumDiaryCols.colSubjectTypeID) = SubjectTypeID
+                                    row.Item(enumDiaryCols.colTypeID) = .Item(enumDiaryStandardEntriesCols.RecordTypeID)
+                                    row.Item(enumDiaryCols.colCategoryID) = SubjectCategoryID
+                                    row.Item(enumDiaryCols.colStatusID) = enumDiaryRecType.InitialContact
+                                    row.Item(enumDiaryCols.colText) = .Item(enumDiaryStandardEntriesCols.Text)
+                                    row.Item(enumDiaryCols.colDollars) = 0
+                                    row.Item(enumDiaryCols.colUserName) = gWinUser
+                                    row.Item(enumDiaryCols.colIsLog) = 0
+                                    row.Item(enumDiaryCols.colLogDiaryID) = 0
+                                    row.Item(enumDiaryCols.colLogDate) = Now
                                     DSinsert.Tables(0).Rows.Add(row)
                                 Next
                             Else
                                 row = DSinsert.Tables(0).NewRow
-                                ' A one-off entry .Item(5) days after dStart.
-                                row.Item(1) = dStart.AddDays(CDbl(.Item(5)))
-                                row.Item(13) = ID
-                                row.Item(14) = SubjectTypeID
-                                row.Item(16) = .Item(3)
-                                row.Item(17) = SubjectCategoryID
-                                row.Item(15) = enumDiaryRecType.InitialContact
-                                row.Item(7) = .Item(4)
-                                row.Item(8) = 0
-                                row.Item(9) = gWinUser
-                                row.Item(10) = 0
-                                row.Item(11) = 0
-                                row.Item(12) = Now
+                                ' A one-off entry the entry's Days after dStart.
+                                row.Item(enumDiaryCols.colDate) = dStart.AddDays(CDbl(.Item(enumDiaryStandardEntriesCols.Days)))
+                                row.Item(enumDiaryCols.colSubjectID) = ID
+                                row.Item(enumDiaryCols.colSubjectTypeID) = SubjectTypeID
+                                row.Item(enumDiaryCols.colTypeID) = .Item(enumDiaryStandardEntriesCols.RecordTypeID)
+                                row.Item(enumDiaryCols.colCategoryID) = SubjectCategoryID
+                                row.Item(enumDiaryCols.colStatusID) = enumDiaryRecType.InitialContact
+                                row.Item(enumDiaryCols.colText) = .Item(enumDiaryStandardEntriesCols.Text)
+                                row.Item(enumDiaryCols.colDollars) = 0
+                                row.Item(enumDiaryCols.colUserName) = gWinUser
+                                row.Item(enumDiaryCols.colIsLog) = 0
+                                row.Item(enumDiaryCols.colLogDiaryID) = 0
+                                row.Item(enumDiaryCols.colLogDate) = Now
                                 DSinsert.Tables(0).Rows.Add(row)
                             End If
                         Loop

@@ -402,31 +402,28 @@ Public Class frmDiary
                 If dv.IsNew = True Then
                     sID = "New"
 
-                    mEditorForm.DataShow(sID, dv.Item(0), Date.Today, "", cmbFname.SelectedValue, cmbFtype.SelectedValue, cmbFstatus.SelectedValue, cmbFEntryType.SelectedValue, cmbFcategory.SelectedValue)
+                    mEditorForm.DataShow(sID, dv.Item(enumDiaryCols.colID), Date.Today, "", cmbFname.SelectedValue, cmbFtype.SelectedValue, cmbFstatus.SelectedValue, cmbFEntryType.SelectedValue, cmbFcategory.SelectedValue)
                 Else
                     sID = ""
-                    ' These indexes are positions in the underlying "Diary" table, not the grid's
-                    ' style order. Going by the write-back below, they are 0 ID, 1 Date, 2 type, 3
-                    ' status, 4 subject name, 5 subject type, 6 category, 7 text, and 13 to 17 the
-                    ' subject, subject type, status, type and category IDs. Reordering the columns
-                    ' DSget returns breaks this mapping.
-                    mEditorForm.DataShow(sID, dv.Item(0), dv.Item(1), dv.Item(7), dv.Item(13), dv.Item(14), dv.Item(15), dv.Item(16), dv.Item(17))
+                    ' These are columns of the underlying "Diary" table, not the grid's style
+                    ' order. Reordering the columns DSget returns breaks this mapping.
+                    mEditorForm.DataShow(sID, dv.Item(enumDiaryCols.colID), dv.Item(enumDiaryCols.colDate), dv.Item(enumDiaryCols.colText), dv.Item(enumDiaryCols.colSubjectID), dv.Item(enumDiaryCols.colSubjectTypeID), dv.Item(enumDiaryCols.colStatusID), dv.Item(enumDiaryCols.colTypeID), dv.Item(enumDiaryCols.colCategoryID))
                 End If
                 With mEditorForm
                     dr = .ShowDialog(gMainForm)
                     If dr = DialogResult.OK Then
-                        dv.Item(2) = .mType
-                        dv.Item(3) = .mStatus
-                        dv.Item(4) = .mSubjectName
-                        dv.Item(5) = .mSubjectType
-                        dv.Item(6) = .mCategory
-                        dv.Item(1) = .mDate
-                        dv.Item(7) = .mText
-                        dv.Item(13) = .mSubjectID
-                        dv.Item(14) = .mSubjectTypeID
-                        dv.Item(15) = .mStatusID
-                        dv.Item(16) = .mTypeID
-                        dv.Item(17) = .mCategoryID
+                        dv.Item(enumDiaryCols.colType) = .mType
+                        dv.Item(enumDiaryCols.colStatus) = .mStatus
+                        dv.Item(enumDiaryCols.colSubjectName) = .mSubjectName
+                        dv.Item(enumDiaryCols.colSubjectType) = .mSubjectType
+                        dv.Item(enumDiaryCols.colCategory) = .mCategory
+                        dv.Item(enumDiaryCols.colDate) = .mDate
+                        dv.Item(enumDiaryCols.colText) = .mText
+                        dv.Item(enumDiaryCols.colSubjectID) = .mSubjectID
+                        dv.Item(enumDiaryCols.colSubjectTypeID) = .mSubjectTypeID
+                        dv.Item(enumDiaryCols.colStatusID) = .mStatusID
+                        dv.Item(enumDiaryCols.colTypeID) = .mTypeID
+                        dv.Item(enumDiaryCols.colCategoryID) = .mCategoryID
 
                         ' Commits the edited row into the table, which adds a new row, so DataSave
                         ' sees it as a change.
