@@ -150,9 +150,8 @@ Public Class frmRel
             If How <> "New" Then
                 If mDSrel.Tables("Rels").Rows.Count > 0 Then
                     Me.Text = mDSrel.Tables("Rels").Rows(0).Item("TypeLiteral") & " - " & mDSrel.Tables("Rels").Rows(0).Item("ChildName")
-                    ' Column 1 holds the relationship type. Its value is kept for the diary filter
-                    ' and for error logging.
-                    mRelTypeID = mDSrel.Tables("Rels").Rows(0).Item(1)
+                    ' The relationship type is kept for the diary filter and for error logging.
+                    mRelTypeID = mDSrel.Tables("Rels").Rows(0).Item(enumRelCols.Type)
                 Else
                     Me.Text = "No Relationship found"
                 End If
@@ -198,16 +197,14 @@ Public Class frmRel
             If mDSListChildren.Tables("ContactsList").Rows.Find(ChildID) Is Nothing Then ChildID = Nothing
             ' New row will always get ID -1, type 1 and status 10
             Dim NewRow(11) As Object
-            ' Column order is fixed: 0 ID, 1 type, 2 parent, 3 child, 4 start date, 5 end date, 6
-            ' status. The -1 ID marks a row not yet saved. Slots left unset take the column
-            ' default.
-            NewRow(0) = -1
-            NewRow(1) = 1
-            NewRow(2) = mParentID
+            ' The -1 ID marks a row not yet saved. Slots left unset take the column default.
+            NewRow(enumRelCols.ID) = -1
+            NewRow(enumRelCols.Type) = 1
+            NewRow(enumRelCols.IDparent) = mParentID
             If ChildID > 0 Then
-                NewRow(3) = ChildID
+                NewRow(enumRelCols.IDchild) = ChildID
             End If
-            NewRow(6) = 10
+            NewRow(enumRelCols.Status) = 10
             mDSrel.Tables("Rels").Rows.Add(NewRow)
             RelShowNew = True
 
@@ -318,39 +315,39 @@ Public Class frmRel
                 If drow.RowState = DataRowState.Added Or _
                     (drow.RowState = DataRowState.Modified) Then
                     fieldName = "Relationship"
-                    If TypeOf (drow.Item(6)) Is DBNull Then
+                    If TypeOf (drow.Item(enumRelCols.Status)) Is DBNull Then
                         message1 &= "You must select a status. " & vbNewLine
-                    ElseIf drow.Item(6) < enumStatus.Enquiry Or drow.Item(6) > enumStatus.Rejected Then
+                    ElseIf drow.Item(enumRelCols.Status) < enumStatus.Enquiry Or drow.Item(enumRelCols.Status) > enumStatus.Rejected Then
                         message1 &= "Invalid Status. " & vbNewLine
                     End If
-                    If TypeOf (drow.Item(1)) Is DBNull Then
+                    If TypeOf (drow.Item(enumRelCols.Type)) Is DBNull Then
                         message1 &= "You must select a type." & vbNewLine
-                    ElseIf drow.Item(1) < 1 Then
+                    ElseIf drow.Item(enumRelCols.Type) < 1 Then
                         message1 &= "Invalid type." & vbNewLine
                     End If
-                    If TypeOf (drow.Item(2)) Is DBNull Then
+                    If TypeOf (drow.Item(enumRelCols.IDparent)) Is DBNull Then
                         message1 &= "You must select a parent." & vbNewLine
-                    ElseIf drow.Item(2) < 1 Then
+                    ElseIf drow.Item(enumRelCols.IDparent) < 1 Then
                         message1 &= "You must select a parent." & vbNewLine
                     End If
-                    If TypeOf (drow.Item(3)) Is DBNull Then
+                    If TypeOf (drow.Item(enumRelCols.IDchild)) Is DBNull Then
                         message1 &= "You must select a child." & vbNewLine
-                    ElseIf drow.Item(3) < 1 Then
+                    ElseIf drow.Item(enumRelCols.IDchild) < 1 Then
                         message1 &= "You must select a child." & vbNewLine
                     End If
 
                     ' Check the dates if the status is Closed or Current or Cancelled
-                    If drow.Item(6) >= enumStatus.Current Then
-                        If TypeOf (drow.Item(4)) Is DBNull Then
+                    If drow.Item(enumRelCols.Status) >= enumStatus.Current Then
+                        If TypeOf (drow.Item(enumRelCols.dateStart)) Is DBNull Then
                             message1 &= "You must enter a start date. " & vbNewLine
-                        ElseIf drow.Item(4) < #1/1/1990# Or drow.Item(4) > #1/1/2100# Then
+                        ElseIf drow.Item(enumRelCols.dateStart) < #1/1/1990# Or drow.Item(enumRelCols.dateStart) > #1/1/2100# Then
                             message1 &= "The start date is less than 1990 or greater than 2100. " & vbNewLine
                         End If
                     End If
-                    If drow.Item(6) >= enumStatus.Finished Then
-                        If TypeOf (drow.Item(5)) Is DBNull Then
+                    If drow.Item(enumRelCols.Status) >= enumStatus.Finished Then
+                        If TypeOf (drow.Item(enumRelCols.dateEnd)) Is DBNull Then
                             message1 &= "You must enter an end date. " & vbNewLine
-                        ElseIf drow.Item(5) < #1/1/1990# Or drow.Item(5) > #1/1/2100# Then
+                        ElseIf drow.Item(enumRelCols.dateEnd) < #1/1/1990# Or drow.Item(enumRelCols.dateEnd) > #1/1/2100# Then
                             message1 &= "The end date is less than 1990 or greater than 2100. " & vbNewLine
                         End If
                     End If
