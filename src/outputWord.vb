@@ -451,17 +451,15 @@ body:
             For i = 0 To dt.DefaultView.Count - 1
                 dr = dt.DefaultView.Item(i)
 
-                ' Columns are read by position: 1, 2, 3, 13, 18 and 24. Reordering the source
-                ' query's columns changes what lands under each heading.
-                oTable.Cell(i + 2, 1).Range.Text = dr(1).ToString
-                oTable.Cell(i + 2, 2).Range.Text = dr(2).ToString
-                oTable.Cell(i + 2, 3).Range.Text = dr(3).ToString
-                oTable.Cell(i + 2, 4).Range.Text = dr(13).ToString
+                oTable.Cell(i + 2, 1).Range.Text = dr(enumContactsListCols.Name).ToString
+                oTable.Cell(i + 2, 2).Range.Text = dr(enumContactsListCols.TypeLiteral).ToString
+                oTable.Cell(i + 2, 3).Range.Text = dr(enumContactsListCols.StatusLiteral).ToString
+                oTable.Cell(i + 2, 4).Range.Text = dr(enumContactsListCols.Town).ToString
 
                 ' Val returns 0 for empty or non-numeric text, so zero, empty and null counts all
                 ' leave the cell blank.
-                If Val(dr(18).ToString) > 0 Then oTable.Cell(i + 2, 5).Range.Text = dr(18).ToString
-                If Val(dr(24).ToString) > 0 Then oTable.Cell(i + 2, 6).Range.Text = dr(24).ToString
+                If Val(dr(enumContactsListCols.Mentees).ToString) > 0 Then oTable.Cell(i + 2, 5).Range.Text = dr(enumContactsListCols.Mentees).ToString
+                If Val(dr(enumContactsListCols.Mentors).ToString) > 0 Then oTable.Cell(i + 2, 6).Range.Text = dr(enumContactsListCols.Mentors).ToString
 
             Next
 
@@ -873,16 +871,16 @@ body:
                 dr = dt.DefaultView(i)
 
                 'Assemble text
-                cellText = "   " + dr(1) + vbCrLf + "   " + dr(5)
-                ' The column 6 line is included only when it has text, so the other lines do not
-                ' leave a blank line.
-                If dr(6).ToString <> "" Then
-                    cellText = cellText + vbCrLf + "   " + dr(6)
+                cellText = "   " + dr(enumContactsListCols.Name) + vbCrLf + "   " + dr(enumContactsListCols.postStreet1)
+                ' The second street line is included only when it has text, so the other lines do
+                ' not leave a blank line.
+                If dr(enumContactsListCols.postStreet2).ToString <> "" Then
+                    cellText = cellText + vbCrLf + "   " + dr(enumContactsListCols.postStreet2)
                 End If
 
-                ' Columns 1, 5, 7, 8 and 9 are joined with + on their raw values, so they must
-                ' hold text for the join to succeed.
-                cellText = cellText + vbCrLf + "   " + dr(7) + "    " + dr(8) + vbCrLf + "   " + dr(9)
+                ' The name and the other address columns are joined with + on their raw values,
+                ' so they must hold text for the join to succeed.
+                cellText = cellText + vbCrLf + "   " + dr(enumContactsListCols.postTown) + "    " + dr(enumContactsListCols.postState) + vbCrLf + "   " + dr(enumContactsListCols.postPostCode)
 
                 'Add cell text
                 oTable.Cell((i + 2) \ 2, ((i Mod 2) + 1)).Range.Text = cellText
