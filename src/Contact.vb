@@ -164,7 +164,7 @@ Public Class Contact
             ' Tables(0) is Contacts, because DatasetGet fills it before any lookup table.
             For Each dr In dsChanged.Tables(0).Rows
                 If dr.RowState = DataRowState.Added Then
-                    gDiary.StandardEntriesAdd(1, Today)
+                    gDiary.StandardEntriesAdd(enumDiaryCategories.Contacts, Today)
                     ' Only one diary entry is made per save, however many rows were added. If
                     ' Update throws, neither the diary entry nor ChangesLog runs. Rows written
                     ' before the failure stay saved.

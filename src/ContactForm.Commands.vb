@@ -515,7 +515,7 @@ Partial Public Class ContactForm
 			DiaryForm.Show()
 
 			' Diary entries from 1990 up to 30 days after today are shown for this contact.
-			DiaryForm.Filter("", New Date(1990, 1, 1), Today.AddDays(30), mID, mType, 1, 0, 1, enumDiaryDSOptions.DiaryEntries)
+			DiaryForm.Filter("", New Date(1990, 1, 1), Today.AddDays(30), mID, mType, 1, 0, enumDiaryCategories.Contacts, enumDiaryDSOptions.DiaryEntries)
 		Catch ex As Exception
 			msg("Error opening Diary for contact:", "cmdDiary_Click", ex)
 		Finally

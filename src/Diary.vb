@@ -438,7 +438,7 @@ Public Class Diary
                             .item(enumDiaryCols.colSubjectID) = row(0)
                             .Item(enumDiaryCols.colSubjectTypeID) = row(1)
                             .Item(enumDiaryCols.colTypeID) = 91
-                            .Item(enumDiaryCols.colCategoryID) = 2
+                            .Item(enumDiaryCols.colCategoryID) = enumDiaryCategories.Rels
                             .Item(enumDiaryCols.colStatusID) = 3
                             .Item(enumDiaryCols.colText) = current
                             .Item(enumDiaryCols.colDollars) = 0D
@@ -452,7 +452,7 @@ Public Class Diary
                             .item(enumDiaryCols.colSubjectID) = row(0)
                             .Item(enumDiaryCols.colSubjectTypeID) = row(1)
                             .Item(enumDiaryCols.colTypeID) = 91
-                            .Item(enumDiaryCols.colCategoryID) = 1
+                            .Item(enumDiaryCols.colCategoryID) = enumDiaryCategories.Contacts
                             .Item(enumDiaryCols.colStatusID) = 3
                             .Item(enumDiaryCols.colText) = current
                             .Item(enumDiaryCols.colDollars) = 0D

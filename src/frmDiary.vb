@@ -558,7 +558,7 @@ Public Class frmDiary
 
                 ' The relationships option is shown only for categories 1 and 2, the only
                 ' categories that have subject type and name lists.
-                If CategoryID = 1 Or CategoryID = 2 Then
+                If CategoryID = enumDiaryCategories.Contacts Or CategoryID = enumDiaryCategories.Rels Then
                     Me.chkRels.Visible = True
                 Else
                     Me.chkRels.Visible = False
@@ -679,10 +679,10 @@ Public Class frmDiary
         Dim oRow As DataRow
         Dim sTableName As String
         Try
-            If CategoryID = 1 Or CategoryID = 2 Then
+            If CategoryID = enumDiaryCategories.Contacts Or CategoryID = enumDiaryCategories.Rels Then
                 ' show subject types
 
-                If CategoryID = 1 Then
+                If CategoryID = enumDiaryCategories.Contacts Then
                     sTableName = "tblContactTypes"
 
                 Else
@@ -720,7 +720,7 @@ Public Class frmDiary
                 Me.cmbFname.SelectedIndex = -1
                 Me.cmbFname.Visible = False
                 lblSubjectMsg.Visible = True
-            ElseIf CategoryID = 3 Then
+            ElseIf CategoryID = enumDiaryCategories.Note Then
                 cmbFtype.SelectedIndex = -1
                 Try
                     ' Wrapped in Try because setting SelectedValue throws while the combo has no
@@ -769,10 +769,10 @@ Public Class frmDiary
                 Me.cmbFname.Visible = False
                 Me.cmbFname.SelectedIndex = -1
                 lblSubjectMsg.Visible = False
-            ElseIf CategoryID = 1 Or CategoryID = 2 Then
+            ElseIf CategoryID = enumDiaryCategories.Contacts Or CategoryID = enumDiaryCategories.Rels Then
                 ' show contacts of type 
                 sDictionaryKey = SubjectTypeID.ToString
-                If CategoryID = 1 Then
+                If CategoryID = enumDiaryCategories.Contacts Then
                     sTableName = "ContactsList"
                     ' The static sLastTableName and sLastDictionaryKey hold the table and subject
                     ' type last loaded. The list is fetched again only when one of them changes.
@@ -786,7 +786,7 @@ Public Class frmDiary
                         oDSsubjects.Tables(sTableName).Rows.InsertAt(oRow, 0)
                         Me.cmbFname.DataSource = oDSsubjects.Tables(sTableName)
                     End If
-                ElseIf CategoryID = 2 Then
+                ElseIf CategoryID = enumDiaryCategories.Rels Then
                     sTableName = "RelsList"
                     If Me.cmbFname.DataSource Is Nothing Or sTableName <> sLastTableName Or sLastDictionaryKey <> sDictionaryKey Then
 

@@ -125,10 +125,10 @@ Partial Public Class frmDiaryEditor
             Dim msg2 As String = ""
             ' Categories 1 and 2 need both a subject type and a subject. Category 3 must have
             ' neither. Any other ID, including 0, is refused.
-            If mCategoryID = 1 Or mCategoryID = 2 Then 'Relationship/Contact
+            If mCategoryID = enumDiaryCategories.Contacts Or mCategoryID = enumDiaryCategories.Rels Then 'Relationship/Contact
                 If mSubjectID < 1 Then msg1 = msg1 + "You must select a subject." + vbCrLf
                 If mSubjectTypeID < 1 Then msg1 = msg1 + "You must select a subject type." + vbCrLf
-            ElseIf mCategoryID = 3 Then 'Note
+            ElseIf mCategoryID = enumDiaryCategories.Note Then 'Note
                 If mSubjectID > 0 Then msg1 = msg1 + "Invalid subject." + vbCrLf
                 If mSubjectTypeID > 0 Then msg1 = msg1 + "Invalid subject type." + vbCrLf
             Else 'Unknown
@@ -218,8 +218,8 @@ Partial Public Class frmDiaryEditor
     Private Function SubjectTypeShow(ByVal CategoryID As Integer, ByVal SubjectTypeid As Integer) As Boolean
         Dim Str As String : Dim Str2 As String : Dim ds As DataSet : Dim Found As Boolean = False
         Try
-            If CategoryID = 1 Or CategoryID = 2 Then
-                If CategoryID = 1 Then
+            If CategoryID = enumDiaryCategories.Contacts Or CategoryID = enumDiaryCategories.Rels Then
+                If CategoryID = enumDiaryCategories.Contacts Then
                     Str = "tblContactTypes.Literal" : Str2 = "tblContactTypes.ID"
                     ' Tag still names the previous category's table here, so the list
                     ' reloads only when the category changes.
@@ -227,7 +227,7 @@ Partial Public Class frmDiaryEditor
                         ds = gContact.DatasetGet(True, #1/1/1990#, #1/1/2090#, -1, 0, 0)
                         cmbSubjectType.DataSource = ds.Tables("tblContactTypes")
                     End If
-                ElseIf CategoryID = 2 Then
+                ElseIf CategoryID = enumDiaryCategories.Rels Then
                     Str = "tblRelTypes.Literal" : Str2 = "tblRelTypes.ID"
                     If cmbSubjectType.DataSource Is Nothing Or cmbSubjectType.Tag <> Str Then
                         ds = gRel.DatasetGet(True, #1/1/1990#, #1/1/2090#, -1, 0, 0)
@@ -239,7 +239,7 @@ Partial Public Class frmDiaryEditor
                 If cmbSubjectType.SelectedValue Is Nothing Then cmbSubjectName.SelectedIndex = -1
                 cmbSubjectName.SelectedIndex = -1
                 cmbSubjectName.Visible = False : lblSubjectName.Text = "" : lblSubjectNote.Visible = False : lblSubjectMsg.Visible = True
-            ElseIf CategoryID = 3 Then
+            ElseIf CategoryID = enumDiaryCategories.Note Then
                 cmbSubjectType.SelectedValue = 0 : cmbSubjectType.Visible = False : cmbSubjectName.Visible = False : cmbSubjectName.SelectedIndex = -1
                 lblSubjectName.Text = "Note" : lblSubjectNote.Visible = True : lblSubjectMsg.Visible = False
             Else
@@ -255,13 +255,13 @@ Partial Public Class frmDiaryEditor
     Private Function SubjectNameShow(ByVal CategoryID As Integer, ByVal SubjectTypeID As Integer, ByVal SubjectID As Integer) As Boolean
         Dim Str As String : Dim Str2 As String : Dim Str3 As String : Dim ds As DataSet : Dim Found As Boolean = False
         Try
-            If CategoryID = 3 Then
+            If CategoryID = enumDiaryCategories.Note Then
                 ' A note has no subject: SubjectTypeShow has shown its label and hint.
             ElseIf SubjectTypeID < 1 Then
                 cmbSubjectName.SelectedIndex = -1 : cmbSubjectName.Visible = False : cmbSubjectName.SelectedIndex = -1
                 lblSubjectName.Text = "Unknown Subject Type" : lblSubjectNote.Visible = False : lblSubjectMsg.Visible = False
-            ElseIf CategoryID = 1 Or CategoryID = 2 Then
-                If CategoryID = 1 Then
+            ElseIf CategoryID = enumDiaryCategories.Contacts Or CategoryID = enumDiaryCategories.Rels Then
+                If CategoryID = enumDiaryCategories.Contacts Then
                     Str = "ContactsList.Name" : Str3 = "ContactsList.ID" : Str2 = SubjectTypeID.ToString
                     ' Tag holds the list and subject type ID the list was loaded for. A different
                     ' type forces a reload filtered by the new type.
@@ -269,7 +269,7 @@ Partial Public Class frmDiaryEditor
                         ds = gContact.DatasetListGet(False, #1/1/1990#, #1/1/2090#, SubjectTypeID, 0)
                         cmbSubjectName.DataSource = ds.Tables("ContactsList")
                     End If
-                ElseIf CategoryID = 2 Then
+                ElseIf CategoryID = enumDiaryCategories.Rels Then
                     Str = "RelsList.Name" : Str3 = "RelsList.ID" : Str2 = SubjectTypeID.ToString
                     If cmbSubjectName.DataSource Is Nothing Or cmbSubjectName.Tag <> Str & Str2 Then
                         ds = gRel.DatasetListGet(False, #1/1/1990#, #1/1/2090#, SubjectTypeID, 0)

@@ -95,7 +95,7 @@ Public Class frmRel
         f.Show()
         ' Lists diary entries from 1/1/1990 up to 30 days after today for this relationship ID and
         ' type.
-        f.Filter("", #1/1/1990#, Today.AddDays(30), mRelID, mRelTypeID, 1, 0, 2, enumDiaryDSOptions.DiaryEntries)
+        f.Filter("", #1/1/1990#, Today.AddDays(30), mRelID, mRelTypeID, 1, 0, enumDiaryCategories.Rels, enumDiaryDSOptions.DiaryEntries)
         f = Nothing
     End Sub
 #End Region
@@ -190,12 +190,12 @@ Public Class frmRel
 
             ' Pick up the list of possible children
             mDSListChildren.Tables("ContactsList").Clear()
-            dsTemp = gContact.DatasetListGet(False, #1/1/1990#, #1/1/2090#, ChildTypeID, 20)
+            dsTemp = gContact.DatasetListGet(False, #1/1/1990#, #1/1/2090#, ChildTypeID, enumStatus.Current)
             mDSListChildren.Merge(dsTemp)
 
             ' Check that the ChildID is in the list - if not then leave the child empty.
             If mDSListChildren.Tables("ContactsList").Rows.Find(ChildID) Is Nothing Then ChildID = Nothing
-            ' New row will always get ID -1, type 1 and status 10
+            ' New row will always get ID -1, type 1 and status Pending
             Dim NewRow(11) As Object
             ' The -1 ID marks a row not yet saved. Slots left unset take the column default.
             NewRow(enumRelCols.ID) = -1
@@ -204,7 +204,7 @@ Public Class frmRel
             If ChildID > 0 Then
                 NewRow(enumRelCols.IDchild) = ChildID
             End If
-            NewRow(enumRelCols.Status) = 10
+            NewRow(enumRelCols.Status) = enumStatus.Pending
             mDSrel.Tables("Rels").Rows.Add(NewRow)
             RelShowNew = True
 
