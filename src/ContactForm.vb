@@ -18,27 +18,17 @@ Partial Public Class ContactForm
 
     'Form overrides dispose to clean up the component list.
     Protected Overloads Overrides Sub Dispose(ByVal disposing As Boolean)
-        ' disposing is True only on an explicit Dispose call; a finaliser run passes False and
-        ' must not touch other managed objects.
         If disposing Then
-            ' components stays Nothing when the designer added no component that needs it, so it
-            ' must be checked before use.
             If Not (components Is Nothing) Then
                 components.Dispose()
             End If
         End If
-        ' The base call must run whether disposing is True or False, so the form still releases
-        ' its window handle and child controls.
         MyBase.Dispose(disposing)
     End Sub
 
     'Required by the Windows Form Designer
     Private components As System.ComponentModel.IContainer
 
-    ''' <summary>
-    ''' WithEvents lets handlers bind to these fields through Handles clauses, and assigning a new
-    ''' control to a field moves those handlers onto it.
-    ''' </summary>
     Friend WithEvents tabStatus As System.Windows.Forms.TabPage
     Friend WithEvents tabAddress As System.Windows.Forms.TabPage
     Friend WithEvents tabBasics As System.Windows.Forms.TabPage
@@ -200,32 +190,13 @@ Partial Public Class ContactForm
 #End Region
 
     ''' <summary>
-    ''' Loading is True only while InitializeComponent runs, so a handler can test it to ignore
-    ''' events raised as the designer sets initial values.
+    ''' While True, the handlers ignore the events raised as code fills or changes the controls.
     ''' </summary>
     Private Loading As Boolean = False
-    ''' <summary>
-    ''' Public so the code that opens the form can set it; this file never assigns it, so it stays 0
-    ''' until that code does.
-    ''' </summary>
     Public mType As Integer
-    ''' <summary>
-    ''' Starts as an empty string rather than Nothing, so string operations on it need no null check
-    ''' before a filter is set.
-    ''' </summary>
     Public mFilter As String = ""
-    ''' <summary>
-    ''' Public and set here to "Contact", so any caller that does not assign it gets that name.
-    ''' </summary>
     Public mTypeName As String = "Contact"
-    ''' <summary>
-    ''' Integer fields start at 0; this file never assigns mID, so any other value must come from
-    ''' outside this file.
-    ''' </summary>
     Public mID As Integer
 
-    ''' <summary>
-    ''' At class level, Dim declares a Private field; it starts at 0 until some code sets it.
-    ''' </summary>
     Dim mListIndex As Integer
 End Class
