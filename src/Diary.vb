@@ -199,7 +199,6 @@ Public Class Diary
     '   Date Created:   06/30/2004
     Public Function DSsave(ByVal DS As DataSet) As Boolean
 
-        Dim DSlog As New DataSet("DiaryDS")
         Dim DScopy As DataSet
 
         ' Copy before Update, because Update accepts changes: afterwards rows are Unchanged and
@@ -221,7 +220,6 @@ Public Class Diary
         Catch err As Exception
             msg("Error saving Diary data:", "DSsave", err)
         Finally
-            DSlog = Nothing
             DScopy = Nothing
             DS = Nothing
         End Try

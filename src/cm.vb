@@ -84,14 +84,11 @@ Partial Public Class cm
             If v = MsgBoxResult.OK Then
 
                 Dim filename As String
-                Dim windowCaption As String
                 Dim ow As outputWord
 
                 Cursor.Current = Cursors.WaitCursor
 
                 ow = New outputWord(True)
-
-                windowCaption = "Monthly Report"
 
                 ' Two-digit year, month and day, so reports made on the same day get the same
                 ' name.

@@ -153,7 +153,6 @@ Public Class outputWord
         Dim oRangeA As Object
         Dim intHold As Integer
         Dim oRangeB As Object
-        Dim tblCount As Integer
         Dim oTable As Object
 
         Try
@@ -191,8 +190,6 @@ Public Class outputWord
                 ' FORMAT TABLE
                 '---------------------------------------------------
                 oTable = oDoc.Tables.Add(Range:=oDoc.Range(Start:=oDoc.Content.End - 1, End:=oDoc.Content.End - 1), NumRows:=clen, NumColumns:=rlen)
-                ' tblCount is assigned but not read.
-                tblCount = oDoc.Tables.Count
                 oTable.Rows.SpaceBetweenColumns = 0.1
                 ' The widths are fractions of the full page width, margins included. On a 595 pt
                 ' page the columns are 119 pt and 357 pt.
@@ -244,7 +241,6 @@ Public Class outputWord
             oRangeB.Font.Bold = True
 
             oTable = oDoc.Tables.Add(Range:=oDoc.Range(Start:=oDoc.Content.End - 1, End:=oDoc.Content.End - 1), NumRows:=rlen, NumColumns:=clen)
-            tblCount = oDoc.Tables.Count
             oTable.Rows.SpaceBetweenColumns = 0.1
             oTable.Columns.Item(1).SetWidth(oDoc.PageSetup.PageWidth * 0.5, WdRulerStyle_wdAdjustNone)
             oTable.Columns.Item(2).SetWidth(oDoc.PageSetup.PageWidth * 0.15, WdRulerStyle_wdAdjustNone)
@@ -298,7 +294,6 @@ body:
         Dim oRangeA As Object
         Dim intHold As Integer
         Dim oRangeB As Object
-        Dim tblCount As Integer
         Dim oTable As Object
 
         Try
@@ -332,7 +327,6 @@ body:
             ' FORMAT TABLE
             '---------------------------------------------------
             oTable = oDoc.Tables.Add(Range:=oDoc.Range(Start:=oDoc.Content.End - 1, End:=oDoc.Content.End - 1), NumRows:=rlen, NumColumns:=clen)
-            tblCount = oDoc.Tables.Count
 
             '---------------------------------------------------
             ' ADD TEXT TO TABLE
@@ -382,7 +376,6 @@ body:
         Dim oRangeA As Object
         Dim intHold As Integer
         Dim oRangeB As Object
-        Dim tblCount As Integer
         Dim oTable As Object
 
         Try
@@ -418,7 +411,6 @@ body:
             ' FORMAT TABLE
             '---------------------------------------------------
             oTable = oDoc.Tables.Add(Range:=oDoc.Range(Start:=oDoc.Content.End - 1, End:=oDoc.Content.End - 1), NumRows:=rlen, NumColumns:=clen)
-            tblCount = oDoc.Tables.Count
             oTable.Rows.SpaceBetweenColumns = 0.1
 
             '---------------------------------------------------
@@ -505,7 +497,6 @@ body:
         Dim oRangeA As Object
         Dim intHold As Integer
         Dim oRangeB As Object
-        Dim tblCount As Integer
         Dim oTable As Object
 
         Dim oCon As OleDb.OleDbConnection = Nothing
@@ -648,7 +639,6 @@ body:
                 clen = tab.Columns.Count
 
                 oTable = oDoc.Tables.Add(Range:=oDoc.Range(Start:=oDoc.Content.End - 1, End:=oDoc.Content.End - 1), NumRows:=rlen, NumColumns:=clen)
-                tblCount = oDoc.Tables.Count
                 oTable.Rows.SpaceBetweenColumns = 0.1
                 ' Only the first (label) column is sized. The count columns keep Word's default
                 ' widths.
@@ -718,7 +708,6 @@ body:
 
                 ' Same layout as the contacts table, with the width set before the column spacing.
                 oTable = oDoc.Tables.Add(Range:=oDoc.Range(Start:=oDoc.Content.End - 1, End:=oDoc.Content.End - 1), NumRows:=rlen, NumColumns:=clen)
-                tblCount = oDoc.Tables.Count
                 oTable.Columns.Item(1).SetWidth(oDoc.PageSetup.PageWidth * 0.12, WdRulerStyle_wdAdjustNone)
                 oTable.Rows.SpaceBetweenColumns = 0.1
 
@@ -778,7 +767,6 @@ body:
                 clen = tab.Columns.Count
 
                 oTable = oDoc.Tables.Add(Range:=oDoc.Range(Start:=oDoc.Content.End - 1, End:=oDoc.Content.End - 1), NumRows:=rlen, NumColumns:=clen)
-                tblCount = oDoc.Tables.Count
                 oTable.Rows.SpaceBetweenColumns = 0.1
 
                 For j = 0 To tab.Columns.Count - 1
@@ -826,7 +814,6 @@ body:
         Dim i As Integer
         Dim rlen, clen As Integer
         Dim dr As DataRowView
-        Dim tblCount As Integer
         Dim oTable As Object
 
         Try
@@ -857,7 +844,6 @@ body:
             ' FORMAT TABLE
             '---------------------------------------------------
             oTable = oDoc.Tables.Add(Range:=oDoc.Range(Start:=oDoc.Content.End - 1, End:=oDoc.Content.End - 1), NumRows:=rlen, NumColumns:=clen)
-            tblCount = oDoc.Tables.Count
             oTable.Range.Font.Size = 14
             ' Eight rows per page and two columns give 16 labels per page on the zero-margin page.
             oTable.Rows.Height = oDoc.PageSetup.PageHeight / 8

@@ -276,11 +276,6 @@ Namespace Stubs
         Friend Sub New(ByVal doc As WordDocument)
             mDoc = doc
         End Sub
-        Public ReadOnly Property Count As Integer
-            Get
-                Return mDoc.Parts.OfType(Of WordTable)().Count()
-            End Get
-        End Property
 
         ''' <summary>A NumRows x NumColumns table of empty cells in place of Range.</summary>
         Public Function Add(ByVal Range As WordRange, ByVal NumRows As Integer, ByVal NumColumns As Integer) As WordTable
