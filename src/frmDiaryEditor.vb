@@ -103,13 +103,11 @@ Partial Public Class frmDiaryEditor
     End Sub
 
     Private Sub dpEntryDate_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles dpEntryDate.ValueChanged
-        Static DateChanging As Boolean
-        DateChanging = True
         ' This also fires when DataShow sets the date. DataShow's Finally resets mDirty
         ' afterwards.
         Try : mDate = sender.Value : lblDate.Text = sender.Value
         Catch Ex As Exception : mValid = False : msg("Error in date change", "dpEntryDate_ValueChanged", Ex)
-        Finally : mDirty = True : DateChanging = False
+        Finally : mDirty = True
         End Try
     End Sub
 #End Region
